@@ -1,0 +1,32 @@
+Partial Public Class frmContracts
+    Inherits System.Windows.Forms.Form
+
+    Public Function m_найтиИндекс(ByVal md As String, ByVal cdLes As String, ByVal cdObj As String, ByVal cdWood As String, ByVal sUchLes As String, ByVal sUr As String, ByVal sQu As String, ByVal sWd As String) As Boolean
+        Try
+            ' Stays 0 when nothing matches, so the first row is then selected and the function
+            ' still returns True.
+            Dim ind As Integer = 0
+
+            ' Mode "1" matches on the object code and ignores cdWood; any other mode matches on
+            ' the species code and ignores cdObj.
+            If md = "1" Then
+                Dim r = From row In dtGrid.Rows.Cast(Of Object)() Where (CType(row, DataGridViewRow).Cells("КодЛесничества").Value.ToString = cdLes) And (CType(row, DataGridViewRow).Cells("КодОбъектаЛС").Value.ToString = cdObj) And (CType(row, DataGridViewRow).Cells("НаименованиеУчЛесничества").Value.ToString = sUchLes) And (CType(row, DataGridViewRow).Cells("Урочище").Value.ToString = sUr) And (CType(row, DataGridViewRow).Cells("Квартал").Value.ToString = sQu) And (CType(row, DataGridViewRow).Cells("Выделы").Value.ToString = sWd)
+                Select row.Index
+                If r.Count > 0 Then
+                    ind = r(0)
+                End If
+            Else
+                Dim r = From row In dtGrid.Rows.Cast(Of Object)() Where (CType(row, DataGridViewRow).Cells("КодЛесничества").Value.ToString = cdLes) And (CType(row, DataGridViewRow).Cells("КодПороды").Value.ToString = cdWood) And (CType(row, DataGridViewRow).Cells("НаименованиеУчЛесничества").Value.ToString = sUchLes) And (CType(row, DataGridViewRow).Cells("Урочище").Value.ToString = sUr) And (CType(row, DataGridViewRow).Cells("Квартал").Value.ToString = sQu) And (CType(row, DataGridViewRow).Cells("Выделы").Value.ToString = sWd)
+                Select row.Index
+                If r.Count > 0 Then
+                    ind = r(0)
+                End If
+            End If
+            dtGrid.Rows(ind).Selected = True
+            Return True
+        Catch ex As Exception
+            ' Reached when a compared cell holds Nothing or the grid has no rows to select.
+            Return False
+        End Try
+    End Function
+End Class
