@@ -118,7 +118,7 @@ Partial Module L_Отчёты
                         ' Parts are not zero-padded: month 3 and day 5 give "_3_5". The same
                         ' pattern builds the folder named in the final message, so the two must
                         ' stay in step.
-                        Dim dt As String = Year(Now) & "_" & Month(Now) & "_" & Day(Now)
+                        Dim dt As String = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 
                         Dim path As Object = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & dt & "\8_RALROLIA_" & mySub & "_" & rdr(0) & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
                         ' When the full path exceeds 255 characters, only the save is skipped. The
@@ -194,7 +194,7 @@ Partial Module L_Отчёты
 
                     CFRXLOut(myWS, Sql, 20, 4)
 
-                    Dim dt As String = Year(Now) & "_" & Month(Now) & "_" & Day(Now)
+                    Dim dt As String = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 
                     ' The name pattern is "8_RALROLIA_<subject>_<forestry>_<period>.xls". It matches
                     ' the all-forestries branch, so a single-forestry run overwrites that
@@ -220,7 +220,7 @@ Partial Module L_Отчёты
 
                 cnAdo.Close()
 
-                MsgBox("Файлы сохранены в папку " & System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & "_" & Day(Now))
+                MsgBox("Файлы сохранены в папку " & System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now))
 
             End If
 

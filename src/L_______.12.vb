@@ -163,7 +163,7 @@ Partial Module L_Отчёты
                     ' конец заполнения отчёта
                     '---------------------------------------------------------------------------------------------------
                     ' сохранение данных
-                    Dim n_file = Year(Now) & "_" & Month(Now) & "_" & Day(Now)
+                    Dim n_file = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
                     Dim myFile = System.IO.Directory.GetCurrentDirectory & "\Выходные_документы\" & n_file & "\4_RALROLIA_" & mySub &
                         "_" & rdr(0) & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
                     ' This check exists only in the all-districts branch. When the path is too
@@ -268,7 +268,7 @@ Partial Module L_Отчёты
                 ' конец заполнения отчёта
                 '-----------------------------------------------------------------------------------------------------
                 ' сохранение данных
-                Dim n_file = Year(Now) & "_" & Month(Now) & "_" & Day(Now)
+                Dim n_file = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
                 Dim myFile = System.IO.Directory.GetCurrentDirectory & "\Выходные_документы\" & n_file & "\4_RALROLIA_" & mySub & "_" & myLesn & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
                 If Dir(myFile) <> "" Then Kill(myFile)
                 myWB.SaveAs(Filename:=myFile)
@@ -289,7 +289,7 @@ Partial Module L_Отчёты
             CnBD.Close()
             ' The folder is rebuilt from Now rather than reusing n_file. It matches only if the
             ' date has not changed since the files were saved.
-            MsgBox("Файлы сохранены в папку " & System.IO.Directory.GetCurrentDirectory & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & "_" & Day(Now))
+            MsgBox("Файлы сохранены в папку " & System.IO.Directory.GetCurrentDirectory & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now))
 
         Catch ex As Exception
             ' On error the Excel instance is not quit through Quit here; only KillKillEXCEL runs.

@@ -81,7 +81,7 @@ Partial Module L_Отчёты
                     CFRXLOut(myWS, SQLText, 16, 4)
                     ' Month and day are not padded with zeros, so month 3 and day 5 give the
                     ' folder "..._3_5".
-                    Dim Папка_Первая As String = Year(Now) & "_" & Month(Now) & "_" & Day(Now) 'Формирование имени первой папки
+                    Dim Папка_Первая As String = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now) 'Формирование имени первой папки
                     Dim ПутьСохранения = IO.Directory.GetCurrentDirectory() + "\Выходные_документы\" + Папка_Первая + "\15_RALROLIA_" + mySub + "_" & rdr.Item(0) & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls" 'Формирование пути сохранения
                     ' A path over 255 characters is not saved. The workbook is still closed and
                     ' the loop goes on to the next district.
@@ -142,7 +142,7 @@ Partial Module L_Отчёты
  " HAVING(((Сп_ВидыМероприятий_15.Выход) <> 0)) " +
  " ORDER BY Сп_ВидыМероприятий_15.КодВидыМероприятий;"
                 CFRXLOut(myWS, SQLText, 16, 4)
-                Dim Папка_Первая As String = Year(Now) & "_" & Month(Now) & "_" & Day(Now) 'Формирование имени первой папки
+                Dim Папка_Первая As String = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now) 'Формирование имени первой папки
                 Dim ПутьСохранения = IO.Directory.GetCurrentDirectory() + "\Выходные_документы\" + Папка_Первая + "\15_RALROLIA_" + mySub + "_" + myLesn + "_" + frmMain.cmbox_ПериодОтчета.Text + ".xls" 'Формирование пути сохранения
                 If FileSystem.Dir(ПутьСохранения) <> "" Then FileSystem.Kill(ПутьСохранения) 'Удаление файла при наличии
                 myWB.SaveAs(Filename:=ПутьСохранения) 'Сохранение файла
@@ -157,7 +157,7 @@ Partial Module L_Отчёты
 
             cn.Close()
 
-            MsgBox("Файлы сохранены в папку " & IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & "_" & Day(Now))
+            MsgBox("Файлы сохранены в папку " & IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now))
         Catch ex As Exception
             ' On any error the connection is closed and the message is shown. Files already saved
             ' stay in place.

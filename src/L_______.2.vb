@@ -35,7 +35,7 @@ Partial Module L_Отчёты
             Dim myLesnSQL As String = Replace(myLesn, "'", "''") 'код лесничества для SQL запроса
             ' Month and day are not zero-padded. The folder name in the final message is built the
             ' same way and must stay in step with this.
-            Dim myDate As String = Year(Now()) & "_" & Month(Now()) & "_" & Day(Now()) 'Дата сообщения
+            Dim myDate As String = Year(Now()) & "_" & Month(Now()) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now()) 'Дата сообщения
 
             Dim objApp = CreateObject("Excel.Application") 'инициализация объекта
 
@@ -378,7 +378,7 @@ Partial Module L_Отчёты
             Call KillKillEXCEL()
             myConnection.Close()
             ' The folder shown here is built the same way as myDate.
-            MsgBox("Файлы сохранены в папку " & System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now()) & "_" & Month(Now()) & "_" & Day(Now()))
+            MsgBox("Файлы сохранены в папку " & System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now()) & "_" & Month(Now()) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now()))
         Catch ex As Exception
             ' Closing the connection here also covers failures after Excel was started.
             myConnection.Close()

@@ -290,7 +290,7 @@ Partial Module L_Отчёты
                 myWB.sheets(1).select
 
                 ' The folder name parts are not zero-padded, so month 3 gives "_3_".
-                pech_Les = Year(Now) & "_" & Month(Now) & "_" & Day(Now)
+                pech_Les = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 
                 sFileName = Directory.GetCurrentDirectory & "\Выходные_документы\" & pech_Les & "\14_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
 

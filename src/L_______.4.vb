@@ -83,7 +83,7 @@ Partial Module L_Отчёты
 
 		'Сохранение отчета с текущей датой
 			'Объявляется переменная, которая будет содержать дату
-			By = Year(Now) & "_" & Month(Now) & "_" & Day(Now)
+			By = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 			' The date folder uses unpadded month and day numbers. The same region and period
 			' saved again on the same day replaces the earlier file.
 			Svod = Directory.GetCurrentDirectory & "\Выходные_документы\" & By & "\16_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
@@ -186,7 +186,7 @@ Partial Module L_Отчёты
 
 		'Сохранение отчета с текущей датой
 			'Объявляется переменная, которая будет содержать дату
-			By = Year(Now) & "_" & Month(Now) & "_" & Day(Now)
+			By = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 			Svod = Directory.GetCurrentDirectory & "\Выходные_документы\" & By & "\15_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
 			If Len(Svod) > 255 Then
 				MsgBox("Очень длинный путь установки программы!!! Отчёт на может быть сохранён!!!")

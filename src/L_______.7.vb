@@ -165,7 +165,7 @@ Partial Module L_Отчёты
 
             ' Month and day have no leading zeros, so single-digit values give a single digit in
             ' the folder name.
-            dirname = Year(Now()) & "_" & Month(Now()) & "_" & Day(Now())
+            dirname = Year(Now()) & "_" & Month(Now()) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now())
 
             sfile = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & _
                             dirname & "\4_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"

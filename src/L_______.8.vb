@@ -119,7 +119,7 @@ Partial Module L_Отчёты
 
             ' Month and day are not zero-padded, so month 3, day 7 gives a folder name ending
             ' "_3_7".
-            strNameYL = CStr(Year(Now)) & "_" & CStr(Month(Now)) & "_" & CStr(Day(Now))
+            strNameYL = CStr(Year(Now)) & "_" & CStr(Month(Now)) & "_" & CStr(Microsoft.VisualBasic.DateAndTime.Day(Now))
 
             ' The period text from the form goes into both the header cell and the file name.
             myFileName = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & strNameYL & "\9_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"

@@ -120,7 +120,7 @@ Partial Module L_Отчёты
 
                     ' Month and day are written without leading zeros. The message at the end
                     ' builds the same name again, so the two must stay in step.
-                    Dim NameFolderToSave As String = Year(Now()) & "_" & Month(Now()) & "_" & Day(Now())
+                    Dim NameFolderToSave As String = Year(Now()) & "_" & Month(Now()) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now())
 
                     Dim myFileName = (Directory.GetCurrentDirectory() & "\Выходные_документы\" & NameFolderToSave & "\16_RALROLIA_" & mySub & "_" & rdr(0) & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls")
 
@@ -195,7 +195,7 @@ Partial Module L_Отчёты
                 L_program.CFRXLOut(myWS, strSQL, 18, 4)
 
 
-                Dim NameFolderToSave As String = Year(Now()) & "_" & Month(Now()) & "_" & Day(Now())
+                Dim NameFolderToSave As String = Year(Now()) & "_" & Month(Now()) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now())
                 Dim myFileName As String = Directory.GetCurrentDirectory() & "\Выходные_документы\" & NameFolderToSave & "\16_RALROLIA_" & mySub & "_" & myLesn & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
 
                 'Если такой файл существует, то удаляем его
@@ -212,7 +212,7 @@ Partial Module L_Отчёты
             KillKillEXCEL()
             conn.Close()
 
-            MsgBox("Файлы сохранены в папку " & Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now()) & "_" & Month(Now()) & "_" & Day(Now()), vbOKOnly)
+            MsgBox("Файлы сохранены в папку " & Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now()) & "_" & Month(Now()) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now()), vbOKOnly)
         Catch ex As Exception
             conn.Close()
             MsgBox(ex.Message)

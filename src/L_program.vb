@@ -288,7 +288,7 @@ Module L_program
         End If
 
         ' Month and day are not zero-padded, so the third month and fifth day give _3_5.
-        nameFolder = Year(Now) & "_" & Month(Now) & "_" & Day(Now)
+        nameFolder = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 
         'Проверяем наличие папки
         pathNameFolder = Dir(pathProject & "\Выходные_документы\" & _
@@ -328,7 +328,7 @@ Module L_program
 
         pathFolder = System.IO.Directory.GetCurrentDirectory() _
                     & Year(Now) & "_" & Month(Now) & _
-                        "_" & Day(Now)
+                        "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 
         'Проверяем наличее подпапки
         pathNameFolder = Dir(pathFolder & "\" & nameFolder, FileAttribute.Directory)

@@ -276,7 +276,7 @@ Partial Public Class frmContracts
             Else
                 arrLesku = (From row As DataRow In mdlПараметры.ds.Tables("Данные") Where _
                             row("КодСубъектаРФ").ToString = cd_Str
-                            Select row("КодЛесничества").ToString).Distinct.ToList
+                            Select codeLes = row("КодЛесничества").ToString).Distinct.ToList
             End If
             For Each lss In arrLesku
                 cd_Les = lss

@@ -26,7 +26,7 @@ Partial Public Class frmContracts
     Private bsCountry As BindingSource
     Private bsGrid As BindingSource
     ''' <summary>
-    ''' Each key is a report table number and selects the query for the matching Данные_&lt;n&gt;RALROLIA
+    ''' Each key is a report table number and selects the query for the matching Данные_&lt;n&gt;ГЛР
     ''' table. Placeholder {0} takes the region code (КодСубъектаРФ) and is always wrapped in single
     ''' quotes, so it is compared as text. Placeholder {1} takes an extra filter, and its form
     ''' differs by key. In "9", "15", "16" and "14" it sits right after an existing WHERE condition,

@@ -50,7 +50,7 @@ Public Class frmMain
             ' "Данные_14ГЛР". The list is appended to, not reset, so it relies on Load running
             ' once.
             For Each item In dict_Заголовок.Keys.ToList
-                listTables.Add("Данные_" & item.Replace("_ООПТ", "") & "RALROLIA")
+                listTables.Add("Данные_" & item.Replace("_ООПТ", "") & "ГЛР")
             Next
             ' The extra table "Данные_14ГЛР_Плюс" is added only when номерГЛР has no "ООПТ".
             If Not номерГЛР.Contains("ООПТ") Then listTables.Add("Данные_14ГЛР_Плюс")

@@ -107,14 +107,14 @@ Module mdlOption
                 dict_wheres.TryGetValue(номерГЛР_безООПТ, where)
                 ' The whole target table is emptied inside the transaction and then refilled from
                 ' ds.
-                query.CommandText = "DELETE FROM Данные_" & номерГЛР_безООПТ & "RALROLIA" & ";"
+                query.CommandText = "DELETE FROM Данные_" & номерГЛР_безООПТ & "ГЛР" & ";"
                 query.ExecuteNonQuery()
                 Dim rows() As DataRow = (CType(ds.Tables("Данные"), DataTable)).Select(where)
                 If rows.Count > 0 Then
                     dtMerge = rows.CopyToDataTable()
                     dtMerge.TableName = "Данные_"
                     ' НаименованиеЛесничества and the listed display columns are not written. The
-                    ' columns left must all exist in Данные_<номер>RALROLIA.
+                    ' columns left must all exist in Данные_<номер>ГЛР.
                     dtMerge.Columns.Remove("НаименованиеЛесничества")
                     'Удаления столбцов иp дataTable
                     For inCol As Integer = dtMerge.Columns.Count - 1 To 0 Step -1
@@ -137,8 +137,8 @@ Module mdlOption
                             ' DBNull. Every other value is sent as text and converted by Jet.
                             query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtMerge.Columns(i).ColumnName.ToString.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
                         Next
-                        Dim queryText As String = String.Format("INSERT INTO Данные_{0}RALROLIA ({1}) VALUES ({2})", номерГЛР_безООПТ, listRemoveColumns, strRemCols.Substring(1))
-                        query.CommandText = String.Format("INSERT INTO Данные_{0}RALROLIA ({1}) VALUES ({2})", номерГЛР_безООПТ, listRemoveColumns, strRemCols.Substring(1))
+                        Dim queryText As String = String.Format("INSERT INTO Данные_{0}ГЛР ({1}) VALUES ({2})", номерГЛР_безООПТ, listRemoveColumns, strRemCols.Substring(1))
+                        query.CommandText = String.Format("INSERT INTO Данные_{0}ГЛР ({1}) VALUES ({2})", номерГЛР_безООПТ, listRemoveColumns, strRemCols.Substring(1))
                         query.ExecuteNonQuery()
 
                     Next
@@ -361,7 +361,7 @@ Module mdlOption
         '      переменные
         '##########################################################
         Dim sqlStr As String = ""
-        Dim nameTable As New List(Of String) From {"Данные_" & номерГЛР_безООПТ & "RALROLIA"}
+        Dim nameTable As New List(Of String) From {"Данные_" & номерГЛР_безООПТ & "ГЛР"}
         Dim obmen As String = ""
         Dim SQLReader As OleDbDataAdapter
         Dim sqlWhereImport As String = "FROM {0} WHERE КодСубъектаРФ=?" & IIf(codeLesn = "*", "", " AND КодЛесничества =?")
@@ -542,7 +542,7 @@ Module mdlOption
     ''' <returns>причину почему база не подходит(если есть), если 0 то всё ОК</returns>
     Public Function ПроверкаБД(ByVal nameBD As String, ByVal codeSub As String, ByRef cdLes As String, ByRef version_Imp As String) As String
         Try
-            Dim listTables As New List(Of String) From {"Вход", "Версия", "Данные_" & номерГЛР_безООПТ & "RALROLIA"}
+            Dim listTables As New List(Of String) From {"Вход", "Версия", "Данные_" & номерГЛР_безООПТ & "ГЛР"}
             ' Starts at 3 and drops by one per required table found, so 0 means Вход, Версия and
             ' the data table all exist.
             Dim countTable As Integer = listTables.Count
@@ -584,7 +584,7 @@ Module mdlOption
                 READball.Close()
 
                 Dim countData As Integer = 0
-                Dim listtable As New List(Of String) From {"Данные_" & номерГЛР_безООПТ & "RALROLIA"}
+                Dim listtable As New List(Of String) From {"Данные_" & номерГЛР_безООПТ & "ГЛР"}
                 If номерГЛР = "14" Then listtable.Add("Данные_14ГЛР_Плюс")
                 For Each nameTable In listtable
                     ' Count(КодСубъектаРФ) counts non-null codes only. For form 14 both data
@@ -1137,7 +1137,7 @@ Module mdlOption
 #Region "Удаление файла с проверкой на открытие в блокноте  -- function deleteFileTXT(nameFile As String) As Boolean"
     Public Function deleteFileTXT(ByVal nameFile As String) As Boolean
         Try
-            If Not System.IO.File.Exists(nameFile) Then
+            If System.IO.File.Exists(nameFile) Then
                 For Each clProcess As Process In Process.GetProcessesByName("notepad")
                     clProcess.Kill()
                 Next
@@ -1167,7 +1167,7 @@ Module mdlOption
                 For Each item As String In nameTab
                     ' For form 14 this counts Данные_14ГЛР and Данные_14ГЛР_Плюс. Any error
                     ' returns False.
-                    Dim cmdd As OleDbCommand = New OleDbCommand(String.Format("SELECT Count(КодСубъектаРФ) AS Cnt FROM Данные_{0}RALROLIA{1};", номерГЛР_безООПТ, item), conHas)
+                    Dim cmdd As OleDbCommand = New OleDbCommand(String.Format("SELECT Count(КодСубъектаРФ) AS Cnt FROM Данные_{0}ГЛР{1};", номерГЛР_безООПТ, item), conHas)
                     NumCount = CInt(cmdd.ExecuteScalar())
                     NumCountAll = NumCountAll + NumCount
                 Next
@@ -1227,6 +1227,7 @@ Module mdlOption
                 MsgBox("Нечего не могу сделать, пардон")
             End If
         End If
+        strBD = localPath + "\" + NewBd + ".mdb"
 
     End Sub
 #End Region
@@ -1420,7 +1421,7 @@ Module mdlOption
                 query.Connection = conn
                 query.Transaction = tran
                 '############### Есть ли в базе такая таблица
-                Dim nameTable As String = "Данные_" & номерГЛР_безООПТ & "RALROLIA2"
+                Dim nameTable As String = "Данные_" & номерГЛР_безООПТ & "ГЛР2"
                 Dim IDTable As Boolean = False
                 Dim tableDB As DataTable = conn.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
 
