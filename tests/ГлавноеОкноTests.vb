@@ -10,7 +10,7 @@ Public Class ГлавноеОкноTests
         Assert.True(окно.cmbox_Лесничество.Items.Count > 1)
         Assert.True(окно.cmbox_ПериодОтчета.Items.Count > 0)
         Assert.True(окно.cmbox_СубъектРФ.Enabled)
-        Assert.Contains("БД_" & номер & "_RALROLIA_1.0.mdb", strBD)
+        Assert.Contains("БД_" & номер & "_RALROLIA_" & dict_Version(номер) & ".mdb", strBD)
         окно.Close()
     End Sub
 
