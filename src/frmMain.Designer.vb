@@ -177,6 +177,7 @@ Partial Class frmMain
         Me.cmbox_ПериодОтчета.Anchor = System.Windows.Forms.AnchorStyles.Top
         Me.cmbox_ПериодОтчета.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbox_ПериодОтчета.FormattingEnabled = True
+        Me.cmbox_ПериодОтчета.FormatString = "d"
         Me.cmbox_ПериодОтчета.Location = New System.Drawing.Point(16, 32)
         Me.cmbox_ПериодОтчета.Margin = New System.Windows.Forms.Padding(3, 3, 3, 8)
         Me.cmbox_ПериодОтчета.Name = "cmbox_ПериодОтчета"

@@ -2,7 +2,11 @@ Module mdlПараметры
 
     ''' <summary>Номер формы RALROLIA из параметра номерГЛР файла 0RALROLIADORRERA24.exe.config (4, 8, 9, 14, 15, 16, 9_ООПТ ...).</summary>
     Public номерГЛР As String = Configuration.ConfigurationManager.AppSettings("номерГЛР")
-    Public номерГЛР_безООПТ As String = номерГЛР.Replace("_ООПТ", "")
+    Public ReadOnly Property номерГЛР_безООПТ As String
+        Get
+            Return номерГЛР.Replace("_ООПТ", "")
+        End Get
+    End Property
 
     Public strConnBD As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}"
     ''' <summary>До m_СоздатьБДПоНомеруГЛР - шаблон БД_XXX_RALROLIA_1.0[_ООПТ].mdb, после - база по номеру RALROLIA.</summary>
@@ -32,12 +36,32 @@ Module mdlПараметры
     Public fileProtocol As String = Application.StartupPath & "\ПротоколЗагрузки.txt"
     Public fileErrors As String = Application.StartupPath & "\ПротоколОшибок.txt"
 
-    Public appProject As String = "АРМ " & номерГЛР & " RALROLIA"
+    Public ReadOnly Property appProject As String
+        Get
+            Return "АРМ " & номерГЛР & " RALROLIA"
+        End Get
+    End Property
     Public appInfoTech As String = "© ФГБУ «Brinevik», 2016 (версия 1.0)"
     Public strПриказ As String = "для ввода, проверки и сводки отчётности"
-    Public strНазваниеПр As String = "Приложение RALROLIA " & номерГЛР
-    Public strПояснениеКЗаголовку As String = "для формирования сведений по форме RALROLIA " & номерГЛР_безООПТ
-    Public Shablon_GLR_sub As String = номерГЛР_безООПТ & "-RALROLIA_суб.xls"
-    Public Shablon_GLR_lesn As String = номерГЛР_безООПТ & "-RALROLIA_лесничество.xls"
+    Public ReadOnly Property strНазваниеПр As String
+        Get
+            Return "Приложение RALROLIA " & номерГЛР
+        End Get
+    End Property
+    Public ReadOnly Property strПояснениеКЗаголовку As String
+        Get
+            Return "для формирования сведений по форме RALROLIA " & номерГЛР_безООПТ
+        End Get
+    End Property
+    Public ReadOnly Property Shablon_GLR_sub As String
+        Get
+            Return номерГЛР_безООПТ & "-RALROLIA_суб.xls"
+        End Get
+    End Property
+    Public ReadOnly Property Shablon_GLR_lesn As String
+        Get
+            Return номерГЛР_безООПТ & "-RALROLIA_лесничество.xls"
+        End Get
+    End Property
 
 End Module

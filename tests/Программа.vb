@@ -3,18 +3,32 @@
 ''' <summary>Запускает программу, как её старт: номер RALROLIA из параметров, база по номеру из шаблона, главное окно.</summary>
 Module Программа
 
+    ''' <summary>
+    ''' Папка программы, Application.StartupPath: под dotnet test это папка testhost, а не папка тестов, поэтому шаблоны баз и
+    ''' Шаблоны из папки тестов переносятся туда, как лежат они рядом с программой.
+    ''' </summary>
     Public ReadOnly Property Папка As String
         Get
             Return Application.StartupPath
         End Get
     End Property
 
+    Private Sub ПеренестиДанныеПрограммы()
+        Dim тесты As String = AppDomain.CurrentDomain.BaseDirectory
+        If Path.GetFullPath(тесты).TrimEnd("/"c) = Path.GetFullPath(Папка).TrimEnd("/"c) Then Exit Sub
+        For Each файл In Directory.GetFiles(тесты, "БД_XXX_RALROLIA_*.mdb")
+            File.Copy(файл, Path.Combine(Папка, Path.GetFileName(файл)), True)
+        Next
+        Directory.CreateDirectory(Path.Combine(Папка, "Шаблоны"))
+        For Each файл In Directory.GetFiles(Path.Combine(тесты, "Шаблоны"))
+            File.Copy(файл, Path.Combine(Папка, "Шаблоны", Path.GetFileName(файл)), True)
+        Next
+    End Sub
+
     ''' <summary>Первый запуск с номером RALROLIA: база по номеру делается заново из шаблона.</summary>
     Function Запустить(ByVal номер As String) As frmMain
+        ПеренестиДанныеПрограммы()
         номерГЛР = номер
-        номерГЛР_безООПТ = номер.Replace("_ООПТ", "")
-        Shablon_GLR_sub = номерГЛР_безООПТ & "-RALROLIA_суб.xls"
-        Shablon_GLR_lesn = номерГЛР_безООПТ & "-RALROLIA_лесничество.xls"
         strBD = Папка & "\БД_XXX_RALROLIA_1.0" & IIf(номер.Contains("ООПТ"), "_ООПТ", "") & ".mdb"
         For Each старая In Directory.GetFiles(Папка, "БД_" & номерГЛР_безООПТ & "_RALROLIA_*.mdb")
             File.Delete(старая)
@@ -33,11 +47,11 @@ Module Программа
         Return окно
     End Function
 
-    ''' <summary>Выполняет запрос к базе программы и возвращает первое значение.</summary>
+    ''' <summary>Выполняет запрос SQLite к базе программы и возвращает первое значение.</summary>
     Function Значение(ByVal sql As String) As Object
-        Using con As New OleDb.OleDbConnection(String.Format(strConnBD, strBD))
+        Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & strBD.Replace("\", "/"))
             con.Open()
-            Return New OleDb.OleDbCommand(sql, con).ExecuteScalar()
+            Return New Mono.Data.Sqlite.SqliteCommand(sql, con).ExecuteScalar()
         End Using
     End Function
 
