@@ -554,7 +554,7 @@ Partial Class frmMain
         Me.Panel_8_ОбновитьСловари.Name = "Panel_8_ОбновитьСловари"
         Me.Panel_8_ОбновитьСловари.Size = New System.Drawing.Size(68, 89)
         Me.Panel_8_ОбновитьСловари.TabIndex = 4
-        Me.Panel_8_ОбновитьСловари.Visible = False
+        Me.Panel_8_ОбновитьСловари.Visible = True
         '
         'TableLayoutPanel6
         '
