@@ -104,6 +104,32 @@ Partial Public Class frmContracts
         End If
     End Sub
 
+    ''' <summary>
+    ''' Shows the filter panel of the configured form (with its buttons) in column 1 of
+    ''' TblLayot_List and folds the columns of the other forms' panels.
+    ''' </summary>
+    Public Function m_ВидФормыВвода() As Boolean
+        Try
+            Dim dictPanel As New Dictionary(Of String, Panel) From {{"9", Panel_9}, {"15", Panel_15}, {"16", Panel_16}, {"8", Panel_8}, {"14", Panel1}}
+            For i As Integer = 1 To 5
+                TblLayot_List.ColumnStyles(i).Width = 0
+            Next
+            For Each item As KeyValuePair(Of String, Panel) In dictPanel
+                item.Value.Visible = item.Key = номерГЛР_безООПТ
+                If item.Value.Visible Then
+                    TblLayot_List.SetColumn(item.Value, 1)
+                    TblLayot_List.ColumnStyles(1).Width = IIf(item.Key = "14", 600, 300)
+                Else
+                    TblLayot_List.SetColumn(item.Value, 2)
+                End If
+            Next
+            btn_СброситьФильтры.Visible = True
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
     Public Function m_ДаннВТаблицу() As Boolean
 
         Dim colName As New Dictionary(Of String, Integer)
@@ -401,6 +427,8 @@ Partial Public Class frmContracts
             End If
 
             m_Фильтры(0)
+            ' The page now shown; checkData names it and a refused change returns to it.
+            dict_cmbIndCur(sender.Name) = sender.SelectedIndex
 
 
             ' Here the comparison is exact on the suffix-free number, so "14" does not match "4".
@@ -430,6 +458,7 @@ Partial Public Class frmContracts
             End If
 
         Else
+            sender.SelectedIndex = dict_cmbIndCur(sender.Name)
             MsgBox("На данной странице в данных есть ошибки!" + vbNewLine + "Вы не можете осуществить переход, пока не исправить ошибки!" + vbNewLine + vbNewLine + "Подробности смотрите в файле ПротоколОшибок.txt (в той же папке, что и программа)", MsgBoxStyle.Exclamation, "Ошибки")
             ' The error log opens in its associated program.
             If IO.File.Exists(fileErrors) Then Process.Start(fileErrors) Else MsgBox("Очень странно: ошибки есть, а файла ПротоколОшибок.txt нет. Вы ничего не делали?")

@@ -229,9 +229,21 @@ Partial Public Class frmContracts
     Private Sub btn_СброситьФильтры_Click(sender As Object, e As EventArgs) Handles btn_СброситьФильтры.Click
         Cursor = Cursors.WaitCursor
         m_Фильтры(3)
+        For Each cmbName As String In dict_cmbIndCur.Keys.ToList
+            dict_cmbIndCur(cmbName) = 0
+        Next
         m_ОформлениеТаблицы()
         Cursor = Cursors.Default
 
+    End Sub
+    Private Sub btn_Break_Pol_Click(sender As Object, e As EventArgs) Handles btn_Break_Pol.Click
+        ' The X beside the right-of-use list puts it back on its first item, "(Все)".
+        Cursor = Cursors.WaitCursor
+        m_Фильтры(2)
+        dict_cmbIndCur(cmbox_ПравоПользования.Name) = 0
+        lbl_Explation.Text = cmbox_ПравоПользования.SelectedItem(1).ToString
+        m_ОформлениеТаблицы()
+        Cursor = Cursors.Default
     End Sub
 
     Private Sub dtGrid_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dtGrid.ColumnHeaderMouseClick

@@ -295,7 +295,7 @@ Partial Public Class frmContracts
                         accSum = (From row As DataRow In mdlПараметры.ds.Tables("Данные") Where _
                                         (row("КодСубъектаРФ").ToString = cd_Str AndAlso
                                         row("КодЛесничества").ToString = cd_Les AndAlso
-                                        row("КодВидаРубок").ToString = cd_Vrubki AndAlso
+                                        Mid(row("КодВидаРубок").ToString, 2) = Mid(cd_Vrubki, 2) AndAlso
                                         row("КодСтроки").ToString Mod 10 = 0 AndAlso row("КодСтроки").ToString <> "30" AndAlso CStr(row("КодСтроки").ToString).Length = 2
                                         )
                                         Select CDec(row(nameCol).ToString)).Sum

@@ -94,6 +94,8 @@ Module mdlOption
         If номерГЛР = "14" Then Return True
         ' Pushes a pending grid edit into ds before the rows are read.
         frm.Validate()
+        ' Mono's Validate does nothing: the grid's cell and the row being edited are ended here.
+        frm.dtGrid.EndEdit() : CType(frm.dtGrid.DataSource, BindingSource).EndEdit()
         Using conLoad As OleDb.OleDbConnection = New OleDb.OleDbConnection(String.Format(strConnBD, strBD))
             conLoad.Open()
             Dim tran As OleDbTransaction = conLoad.BeginTransaction(IsolationLevel.ReadCommitted)
