@@ -353,6 +353,7 @@ Partial Public Class frmContracts
                 m_ОформлениеТаблицы()
                 visibleRowCount = dtGrid.Rows.GetRowCount(DataGridViewElementStates.Visible)
                 'обновляем индекс строки на которой установлен фокус
+                dtGrid.ClearSelection()
                 If visibleRowCount <> 0 Then
                     ' After deletion the same position is selected again, or the last visible row
                     ' if the position is now past the end. For example, deleting index 5 of 6 rows

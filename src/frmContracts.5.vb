@@ -22,6 +22,7 @@ Partial Public Class frmContracts
                     ind = r(0)
                 End If
             End If
+            dtGrid.ClearSelection()
             dtGrid.Rows(ind).Selected = True
             Return True
         Catch ex As Exception
