@@ -406,8 +406,28 @@ Namespace Global.System.Data.OleDb
             RewriteUpdateJoin(toks)
             MoveOrderByAfterUnion(toks)
             ConstantsInGroupBy(toks)
+            HavingWithoutGroupBy(toks)
             Return n
         End Function
+
+        ''' <summary>HAVING on plain columns in a SELECT with neither GROUP BY nor WHERE filters the rows before they are summed,
+        ''' as WHERE: SQLite would sum every row and test the condition on one of them.</summary>
+        Private Shared Sub HavingWithoutGroupBy(ByVal toks As List(Of String))
+            Dim depth As Integer() = Depths(toks)
+            For h As Integer = 0 To toks.Count - 1
+                If Not IsWord(toks(h), "HAVING") Then Continue For
+                Dim plain As Boolean = True
+                For k As Integer = h - 1 To 0 Step -1
+                    If depth(k) < depth(h) OrElse (depth(k) = depth(h) AndAlso IsWord(toks(k), "SELECT")) Then Exit For
+                    If depth(k) = depth(h) AndAlso (IsWord(toks(k), "GROUP") OrElse IsWord(toks(k), "WHERE")) Then plain = False
+                Next
+                For k As Integer = h + 1 To toks.Count - 1
+                    If depth(k) < depth(h) OrElse (depth(k) = depth(h) AndAlso {"ORDER", "UNION"}.Contains(toks(k).ToUpperInvariant())) Then Exit For
+                    If {"SUM", "COUNT", "AVG", "MIN", "MAX", "FIRST", "LAST"}.Contains(toks(k).ToUpperInvariant()) Then plain = False
+                Next
+                If plain Then toks(h) = "WHERE"
+            Next
+        End Sub
 
         ''' <summary>A number alone as a GROUP BY term is a constant in Jet but a column position in SQLite: it becomes text.</summary>
         Private Shared Sub ConstantsInGroupBy(ByVal toks As List(Of String))
