@@ -33,12 +33,6 @@ Namespace Global.System.Data.OleDb
             Me.ConnectionString = connectionString
         End Sub
 
-        Public ReadOnly Property State As ConnectionState
-            Get
-                Return If(Sqlite Is Nothing, ConnectionState.Closed, ConnectionState.Open)
-            End Get
-        End Property
-
         Public Sub Open()
             If Sqlite IsNot Nothing Then Throw New InvalidOperationException("The connection is already open.")
             Dim parts As Dictionary(Of String, String) = ParseConnectionString(ConnectionString)
@@ -323,12 +317,6 @@ Namespace Global.System.Data.OleDb
         Public ReadOnly Property FieldCount As Integer
             Get
                 Return Names.Count
-            End Get
-        End Property
-
-        Public ReadOnly Property IsClosed As Boolean
-            Get
-                Return closed
             End Get
         End Property
 
