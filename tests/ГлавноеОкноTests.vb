@@ -15,6 +15,12 @@ Public Class ГлавноеОкноTests
     End Sub
 
     <Fact>
+    Public Sub Неизвестный_номер_не_оставляет_базы()
+        Стартовать("7")
+        Assert.Empty(Directory.GetFiles(Папка, "БД_7_RALROLIA_*.mdb"))
+    End Sub
+
+    <Fact>
     Public Sub Подтвердить_сохраняет_организацию_и_закрывает_выбор_до_перезапуска()
         Dim окно = Запустить("9")
         окно.cmbox_СубъектРФ.SelectedIndex = 1

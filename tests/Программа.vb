@@ -27,15 +27,27 @@ Module Программа
 
     ''' <summary>Первый запуск с номером RALROLIA: база по номеру делается заново из шаблона.</summary>
     Function Запустить(ByVal номер As String) As frmMain
+        Стартовать(номер)
+        Return Перезапустить()
+    End Function
+
+    ''' <summary>Старт программы (её OnCreateMainForm) с номером RALROLIA от шаблона базы, без показа главного окна.</summary>
+    Sub Стартовать(ByVal номер As String)
         ПеренестиДанныеПрограммы()
         номерГЛР = номер
         strBD = Папка & "\БД_XXX_RALROLIA_1.0" & IIf(номер.Contains("ООПТ"), "_ООПТ", "") & ".mdb"
         For Each старая In Directory.GetFiles(Папка, "БД_" & номерГЛР_безООПТ & "_RALROLIA_*.mdb")
             File.Delete(старая)
         Next
-        m_СоздатьБДПоНомеруГЛР()
-        Return Перезапустить()
-    End Function
+        Dim старт As New Старт()
+    End Sub
+
+    Private Class Старт
+        Inherits Global._0_RALROLIA_DORRERA_24.My.MyApplication
+        Sub New()
+            OnCreateMainForm()
+        End Sub
+    End Class
 
     ''' <summary>Новый запуск на той же базе: главное окно открывается заново.</summary>
     Function Перезапустить() As frmMain
