@@ -431,24 +431,6 @@ Partial Public Class frmContracts
             dict_cmbIndCur(sender.Name) = sender.SelectedIndex
 
 
-            ' Here the comparison is exact on the suffix-free number, so "14" does not match "4".
-            If номерГЛР_безООПТ = "9" Then
-                Me.lbl_Explation.Text = Me.cmbox_ПравоПользования.SelectedItem(1).ToString
-            ElseIf номерГЛР_безООПТ = "15" Then
-                Me.lbl_Explation.Text = Me.cmbox_Вкладки_15.SelectedItem(1).ToString
-            ElseIf номерГЛР_безООПТ = "16" Then
-                Me.lbl_Explation.Text = Me.cmbox_Вкладки_16.SelectedItem(1).ToString
-            ElseIf номерГЛР_безООПТ = "4" Then
-                Me.ToolStripLabel1.Text = ""
-            ElseIf номерГЛР_безООПТ = "8" Then
-                Me.lbl_Explation.Text = Me.cmbox_Вкладки_8.SelectedItem(1).ToString
-            ElseIf номерГЛР_безООПТ = "14" Then
-                Me.lbl_Explation.Text = Me.cmbox_Вкладки_14.SelectedItem(1).ToString
-            End If
-
-            Me.lbl_Lesn.Text = Me.cmbox_Лесничество.SelectedItem(2).ToString
-
-
             ' ReadOnly and colour are set per row, so they have to be applied again after each
             ' reload.
             m_ОформлениеТаблицы()
@@ -466,9 +448,22 @@ Partial Public Class frmContracts
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub cmbox_Вкладки_14_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbox_Вкладки_14.SelectionChangeCommitted
-        ' This event is also handled by the shared filter handler, so both run. Code "30" hides
-        ' the add, edit and delete buttons.
+    Private Sub cmbox_Лесничество_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbox_Лесничество.SelectedIndexChanged, cmbox_ПравоПользования.SelectedIndexChanged, cmbox_Вкладки_15.SelectedIndexChanged, cmbox_Вкладки_16.SelectedIndexChanged, cmbox_Вкладки_8.SelectedIndexChanged, cmbox_Вкладки_14.SelectedIndexChanged
+        ' The navigator names the current items, whoever changed the index: a commit, a filter
+        ' reset or a refused change. Only the configured form's lists are bound, and a list being
+        ' bound at load may have no item yet.
+        Dim cmb As ComboBox = sender
+        If cmb.SelectedItem Is Nothing Then Exit Sub
+        If cmb Is cmbox_Лесничество Then
+            Me.lbl_Lesn.Text = cmb.SelectedItem(2).ToString
+        Else
+            Me.lbl_Explation.Text = cmb.SelectedItem(1).ToString
+        End If
+    End Sub
+
+    Private Sub cmbox_Вкладки_14_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbox_Вкладки_14.SelectedIndexChanged
+        ' Code "30" hides the add, edit and delete buttons, whoever changed the page.
+        If Me.cmbox_Вкладки_14.SelectedItem Is Nothing Then Exit Sub
         Me.btn_Добавить.Visible = Me.cmbox_Вкладки_14.SelectedItem(0).ToString <> "30"
         Me.btn_Редактировать.Visible = Me.cmbox_Вкладки_14.SelectedItem(0).ToString <> "30"
         Me.btn_УдалитьЗапись.Visible = Me.cmbox_Вкладки_14.SelectedItem(0).ToString <> "30"

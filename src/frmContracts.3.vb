@@ -111,18 +111,19 @@ Partial Public Class frmContracts
         If (e.Context = (DataGridViewDataErrorContexts.Parsing Or DataGridViewDataErrorContexts.Commit) Or DataGridViewDataErrorContexts.Commit _
                                  Or e.Context = DataGridViewDataErrorContexts.CurrentCellChange) Then
             MsgBox("Введенное значение не соответствует типу поля!" & vbNewLine & vbNewLine & "Введите правильное значение.", 48, "Ошибка ввода")
-            ' Grid column and row indexes are applied directly to the Данные table, which is
-            ' correct only while the grid's columns and rows line up with the table's. A DateTime
-            ' cell is cleared to DBNull, integer and decimal fields are set to zero, and strings
-            ' are set to empty. Other types keep their value.
+            ' The grid column index is applied directly to the Данные table, which is correct
+            ' only while the grid's columns line up with the table's; the row is the one behind
+            ' the grid row, whatever the filter. A DateTime cell is cleared to DBNull, integer and
+            ' decimal fields are set to zero, and strings are set to empty. Other types keep their
+            ' value.
             If ds.Tables("Данные").Columns(e.ColumnIndex).DataType.ToString() = "System.DateTime" Then
                 dtGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = DBNull.Value
             ElseIf ds.Tables("Данные").Columns(e.ColumnIndex).DataType.ToString() = "System.Int32" Then
-                ds.Tables("Данные").Rows(e.RowIndex).Item(e.ColumnIndex) = 0
+                dtGrid.Rows(e.RowIndex).DataBoundItem.Row.Item(e.ColumnIndex) = 0
             ElseIf ds.Tables("Данные").Columns(e.ColumnIndex).DataType.ToString() = "System.Decimal" Then
-                ds.Tables("Данные").Rows(e.RowIndex).Item(e.ColumnIndex) = 0.0
+                dtGrid.Rows(e.RowIndex).DataBoundItem.Row.Item(e.ColumnIndex) = 0.0
             ElseIf ds.Tables("Данные").Columns(e.ColumnIndex).DataType.ToString() = "System.String" Then
-                ds.Tables("Данные").Rows(e.RowIndex).Item(e.ColumnIndex) = ""
+                dtGrid.Rows(e.RowIndex).DataBoundItem.Row.Item(e.ColumnIndex) = ""
             End If
         End If
 
@@ -159,7 +160,10 @@ Partial Public Class frmContracts
     Public Sub m_Фильтры(Optional ByVal mode As Integer = 0)
         Try
             Dim filterText As String = ""
-            Dim cmb As New ComboBox
+            Dim cmb As ComboBox = Nothing
+            ' A cell in edit is ended first, so that its value stays in its own row when the filter
+            ' changes the rows shown.
+            dtGrid.EndEdit() : bsGrid.EndEdit()
             ' The register number picks the combo that modes 2 and 3 reset.
             Select Case номерГЛР_безООПТ
                 Case "9"
@@ -241,7 +245,6 @@ Partial Public Class frmContracts
         Cursor = Cursors.WaitCursor
         m_Фильтры(2)
         dict_cmbIndCur(cmbox_ПравоПользования.Name) = 0
-        lbl_Explation.Text = cmbox_ПравоПользования.SelectedItem(1).ToString
         m_ОформлениеТаблицы()
         Cursor = Cursors.Default
     End Sub

@@ -144,8 +144,8 @@ Module mdlOption
                         query.ExecuteNonQuery()
 
                     Next
-                    tran.Commit()
                 End If
+                tran.Commit()
 
                 Return True
             Catch ex As Exception

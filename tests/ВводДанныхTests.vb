@@ -58,6 +58,52 @@ Public Class ВводДанныхTests
     End Sub
 
     <Fact>
+    Public Sub Обнулённые_данные_удаляются_из_базы()
+        Dim окно = Запустить("9")
+        Dim ввод = ОткрытьВвод(окно)
+        ввод.dtGrid.Rows(0).Cells("Древесина").Value = 3
+        ввод.Close()
+        ввод = ОткрытьВвод(окно)
+        ввод.dtGrid.Rows(0).Cells("Древесина").Value = 0
+        ввод.Close()
+        Assert.Equal(0, CInt(Значение("SELECT Count(*) FROM Данные_9ГЛР")))
+        окно.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Сброс_фильтров_формы_4_возвращает_первое_лесничество()
+        Dim окно = Запустить("4")
+        Dim ввод = ОткрытьВвод(окно)
+        ввод.cmbox_Лесничество.SelectedIndex = 1
+        ввод.m_Фильтры(0)
+        Assert.Equal("Речное лесничество", ввод.lbl_Lesn.Text)
+        ввод.btn_СброситьФильтры.PerformClick()
+        Assert.Equal("Горное лесничество", ввод.lbl_Lesn.Text)
+        Assert.All(ввод.dtGrid.Rows.Cast(Of DataGridViewRow), Sub(r) Assert.Equal("01", r.Cells("КодЛесничества").Value))
+        ввод.Close()
+        окно.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Сброс_фильтров_оставляет_правку_в_её_строке()
+        Dim окно = Запустить("15")
+        Dim ввод = ОткрытьВвод(окно)
+        ввод.cmbox_Лесничество.SelectedIndex = 1
+        ввод.m_Фильтры(0)
+        With ввод.dtGrid
+            .CurrentCell = .Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("КодВидыМероприятий").Value = "021").Cells("ОбъёмУстан")
+            .BeginEdit(True)
+            .EditingControl.Text = "7"
+            .NotifyCurrentCellDirty(True)
+        End With
+        ввод.btn_СброситьФильтры.PerformClick()
+        Assert.Equal(7.0, CDbl(Строка("КодВидыМероприятий", "021", "02")("ОбъёмУстан")))
+        Assert.Single(ds.Tables("Данные").Select("ОбъёмУстан<>0"))
+        ввод.Close()
+        окно.Close()
+    End Sub
+
+    <Fact>
     Public Sub Итоги_формы_15_считаются_из_строк()
         Dim окно = Запустить("15")
         Dim ввод = ОткрытьВвод(окно)
@@ -101,7 +147,7 @@ Public Class ВводДанныхTests
 
     <Theory>
     <InlineData("15", "031", "030", "МЕНЬШЕ")>
-    <InlineData("16", "20105", "20100", "БОЛЬШЕ")>
+    <InlineData("16", "20110", "20100", "в строке 2010 должно быть равен или БОЛЬШЕ суммарного значения в строках 2011,2012")>
     Public Sub Проверка_пишет_нарушения_в_протокол(ByVal номер As String, ByVal больший As String, ByVal меньший As String, ByVal правило As String)
         Dim окно = Запустить(номер)
         Dim ввод = ОткрытьВвод(окно)

@@ -119,4 +119,14 @@ Public Class Форма14Tests
         окно.Close()
     End Sub
 
+    <Fact>
+    Public Sub Кнопки_записей_скрыты_на_итоговом_разделе_до_сброса_фильтров()
+        Dim т = Таблица(0, 2)
+        Assert.False(т.btn_Добавить.Visible)
+        т.btn_СброситьФильтры.PerformClick()
+        Assert.True(т.btn_Добавить.Visible)
+        т.Close()
+        окно.Close()
+    End Sub
+
 End Class
