@@ -73,7 +73,7 @@ Public Class frmAdd
             Me.refMain_.m_найтиИндекс(modeF, cd_Les_, _
                                    cmbox_Объект.SelectedItem(0).ToString, _
                                    "", _
-                                   cmbox_УчЛесво.SelectedItem(3).ToString,
+                                   cmbox_УчЛесво.SelectedItem?(3).ToString,
                                    txtbox_Урочище.Text.ToString, _
                                    txtbox_Квартал.Text.ToString, _
                                    txtbox_Выдел.Text.ToString)
@@ -81,7 +81,7 @@ Public Class frmAdd
             Me.refMain_.m_найтиИндекс(modeF, cd_Les_, _
                                    "", _
                                    cmbox_Порода.SelectedItem(0).ToString, _
-                                   cmbox_УчЛесво.SelectedItem(3).ToString,
+                                   cmbox_УчЛесво.SelectedItem?(3).ToString,
                                    txtbox_Урочище.Text.ToString, _
                                    txtbox_Квартал.Text.ToString, _
                                    txtbox_Выдел.Text.ToString)
@@ -269,6 +269,9 @@ Public Class frmAdd
             ElseIf txtbox_Квартал.Text = "" Then
                 MsgBox("Поле Квартал не может быть пустым!", MsgBoxStyle.OkOnly)
                 Return False
+            ElseIf cmbox_УчЛесво.SelectedIndex = -1 Then
+                MsgBox("Поле Участковое лесничество не может быть пустым!", MsgBoxStyle.OkOnly)
+                Return False
             ElseIf modeF = "1" Then
                 ' A failed parse leaves poleValue at 0, so non-numeric text is rejected the same
                 ' way as an empty or zero area.
@@ -301,12 +304,12 @@ Public Class frmAdd
     ''' </summary>
     Private Function m_ИзмТолькоНеВажныеЧасти(ByVal md As Boolean) As Boolean
         If md Then Return True
-        Dim dict As New Dictionary(Of Integer, String) From {
-            {6, cmbox_УчЛесво.SelectedItem(3).ToString},
-            {7, txtbox_Урочище.Text},
-            {8, txtbox_Квартал.Text},
-            {9, txtbox_Выдел.Text}}
         Try
+            Dim dict As New Dictionary(Of Integer, String) From {
+                {6, cmbox_УчЛесво.SelectedItem(3).ToString},
+                {7, txtbox_Урочище.Text},
+                {8, txtbox_Квартал.Text},
+                {9, txtbox_Выдел.Text}}
             If modeF = "1" Then
                 dict.Add(5, cmbox_Объект.SelectedItem(1).ToString)
             ElseIf modeF = "2" Then

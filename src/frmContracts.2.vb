@@ -150,7 +150,7 @@ Partial Public Class frmContracts
                 colName.Add("Наименование", 750)
                 colName.Add("ЕдИзмЛ", 50)
                 colName.Add("КодСтроки", 50)
-            ElseIf номерГЛР.Contains("4") Then
+            ElseIf номерГЛР = "4" Then
                 colName.Add("НаименованиеУчЛесничества", 250)
             ElseIf номерГЛР.Contains("8") Then
                 colName.Add("Наименование", 250)

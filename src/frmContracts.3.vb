@@ -108,8 +108,8 @@ Partial Public Class frmContracts
         Me.Close()
     End Sub
     Private Sub DataGridView_DataError(sender As Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dtGrid.DataError
-        If (e.Context = (DataGridViewDataErrorContexts.Parsing Or DataGridViewDataErrorContexts.Commit) Or DataGridViewDataErrorContexts.Commit _
-                                 Or e.Context = DataGridViewDataErrorContexts.CurrentCellChange) Then
+        If (e.Context And (DataGridViewDataErrorContexts.Parsing Or DataGridViewDataErrorContexts.Commit _
+                                 Or DataGridViewDataErrorContexts.CurrentCellChange)) <> 0 Then
             MsgBox("Введенное значение не соответствует типу поля!" & vbNewLine & vbNewLine & "Введите правильное значение.", 48, "Ошибка ввода")
             ' The grid column index is applied directly to the Данные table, which is correct
             ' only while the grid's columns line up with the table's; the row is the one behind

@@ -26,9 +26,9 @@ Partial Public Class frmContracts
             ' before the error file is touched.
             If Not arrGLR.Contains(mdlПараметры.номерГЛР_безООПТ) Then Return
             If IO.File.Exists(mdlПараметры.fileErrors) Then
-                ' Every running Notepad process is closed here, not only one that may be showing
-                ' the error file.
-                For Each p1 As Process In Process.GetProcessesByName("notepad") : p1.Kill() : Next
+                ' Only a Notepad whose window shows the error file is closed here.
+                For Each p1 As Process In Process.GetProcessesByName("notepad") : If InStr(p1.MainWindowTitle, IO.Path.GetFileNameWithoutExtension(mdlПараметры.fileErrors)) > 0 Then p1.Kill()
+                Next
             End If
             ' "-".PadLeft(30) gives 29 spaces and one dash, 30 characters in all.
             mdlOption.WriterTXT(mdlПараметры.fileErrors, "-".PadLeft(30), False)
@@ -70,7 +70,7 @@ Partial Public Class frmContracts
                                     ' The timestamp and the tab name are written only once, before
                                     ' the first mismatch of the run.
                                     If Not isDirty = True Then
-                                        mdlOption.WriterTXT(mdlПараметры.fileErrors, Now.ToString("yyyy.MM.dd hh:mm:ss"), True)
+                                        mdlOption.WriterTXT(mdlПараметры.fileErrors, Now.ToString("yyyy.MM.dd HH:mm:ss"), True)
                                         ' If the combo name is missing from the dictionary,
                                         ' TryGetValue sets the index to 0, so the first tab name
                                         ' is used.
@@ -105,7 +105,7 @@ Partial Public Class frmContracts
                             '(Итоговая строка)
                             If d.Key = "БольшеСуммы" And Math.Round(valColCurStr, 4) < Math.Round(valPlan, 4) Then
                                 If Not isDirty Then
-                                    mdlOption.WriterTXT(mdlПараметры.fileErrors, Now.ToString("yyyy.MM.dd hh:mm:ss"), True)
+                                    mdlOption.WriterTXT(mdlПараметры.fileErrors, Now.ToString("yyyy.MM.dd HH:mm:ss"), True)
                                     dict_cmbIndCur.TryGetValue(cmbox_Вкладки_16.Name, indCurrentItem)
                                     mdlOption.WriterTXT(mdlПараметры.fileErrors, cmbox_Вкладки_16.Items(indCurrentItem)(1).ToString.ToUpper, True) 'название RALROLIA     Item(0)='Показатель' Item(1)='Наименование RALROLIA'
                                 End If

@@ -3,9 +3,9 @@ Partial Public Class frmContracts
 
     Public Function m_найтиИндекс(ByVal md As String, ByVal cdLes As String, ByVal cdObj As String, ByVal cdWood As String, ByVal sUchLes As String, ByVal sUr As String, ByVal sQu As String, ByVal sWd As String) As Boolean
         Try
-            ' Stays 0 when nothing matches, so the first row is then selected and the function
-            ' still returns True.
-            Dim ind As Integer = 0
+            ' Stays -1 when nothing matches: the selection is then left as it is and the function
+            ' returns False.
+            Dim ind As Integer = -1
 
             ' Mode "1" matches on the object code and ignores cdWood; any other mode matches on
             ' the species code and ignores cdObj.
@@ -22,6 +22,7 @@ Partial Public Class frmContracts
                     ind = r(0)
                 End If
             End If
+            If ind < 0 Then Return False
             dtGrid.ClearSelection()
             dtGrid.Rows(ind).Selected = True
             Return True

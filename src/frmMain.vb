@@ -36,7 +36,7 @@ Public Class frmMain
             lbl_Msg_Imp.Text = String.Format("При объединении данных в одну базу (загрузка {0} в сводную базу по субъекту) или при  переходе на новую версию",
                                              IIf(номерГЛР.Contains("_ООПТ"), "ООПТ", "лесничеств"))
 
-            If Not m_ПроверкаСуществНеобхПапок() Then Me.Close()
+            If Not m_ПроверкаСуществНеобхПапок() Then Me.Close() : Exit Sub
 
             If Not m_ВзятьИнфоВход(КодСубъекта, КодЛесничества) Then Throw New MyException("Не могу взять входные настройки!")
             If Not m_ВзятьСловари() Then Throw New MyException("Не могу взять словари!")
@@ -185,7 +185,7 @@ Public Class frmMain
     Private Sub btn_ОбновитьСловари_Click(sender As Object, e As EventArgs) Handles btn_ОбновитьСловари.Click
         Me.Cursor = Cursors.WaitCursor
         m_ОбновитьСловари()
-        If Not m_ВзятьСловари() Then Throw New MyException("Не могу взять словари!")
+        If Not m_ВзятьСловари() Then MsgBox("Не могу взять словари!", MsgBoxStyle.Exclamation, "Error")
         m_ОбновлениеСписковСубЛесн(Me.cmbox_СубъектРФ, Me.cmbox_Лесничество, Me.cmbox_ПериодОтчета, 0, 4)
         Me.Cursor = Cursors.Default
     End Sub

@@ -17,6 +17,12 @@ Public Class Process
         Return System.Diagnostics.Process.GetProcessesByName(processName).Select(Function(p) New Process(p)).ToArray()
     End Function
 
+    Public ReadOnly Property MainWindowTitle As String
+        Get
+            Return Процесс.MainWindowTitle
+        End Get
+    End Property
+
     Public Sub Kill()
         Процесс.Kill()
     End Sub

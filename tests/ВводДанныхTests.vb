@@ -156,7 +156,14 @@ Public Class ВводДанныхTests
         ввод.checkData()
         Assert.Contains(правило, File.ReadAllText(fileErrors, Text.Encoding.GetEncoding(1251)))
         Строка("КодВидыМероприятий", меньший)("ОбъёмВыполнение") = 2
-        ввод.checkData()
+        ' Блокнот пользователя с другим текстом остаётся открытым, когда протокол пишется заново.
+        Dim блокнот = Path.Combine(Path.GetTempPath(), "notepad")
+        File.Copy("/bin/sleep", блокнот, True)
+        Using другой = Diagnostics.Process.Start(блокнот, "60")
+            ввод.checkData()
+            Assert.False(другой.WaitForExit(500))
+            другой.Kill()
+        End Using
         Assert.DoesNotContain(правило, File.ReadAllText(fileErrors, Text.Encoding.GetEncoding(1251)))
         ввод.Close()
         окно.Close()

@@ -18,8 +18,9 @@ Public Class Форма14Tests
         Return т
     End Function
 
-    ''' <summary>Нажимает кнопку таблицы и, пока открыт её диалог frmAdd, заполняет поля, проверяет и сохраняет их кодом окна (без сообщения об успехе).</summary>
-    Private Function Сохранить(ByVal кнопка As Button, ByVal заполнить As Action(Of frmAdd)) As Boolean
+    ''' <summary>Нажимает кнопку таблицы и, пока открыт её диалог frmAdd, заполняет поля, проверяет и сохраняет их кодом окна (без сообщения об успехе);
+    ''' без записать диалог закрывается несохранённым.</summary>
+    Private Function Сохранить(ByVal кнопка As Button, ByVal заполнить As Action(Of frmAdd), Optional ByVal записать As Boolean = True) As Boolean
         Dim итог As Boolean = False, ошибка As Exception = Nothing
         Dim таймер As New Timer With {.Interval = 50}
         AddHandler таймер.Tick, Sub()
@@ -28,7 +29,7 @@ Public Class Форма14Tests
                                     таймер.Stop()
                                     Try
                                         заполнить(f)
-                                        итог = Вызвать(f, "m_ПроверкаДанных") AndAlso Вызвать(f, "m_СохранитьДанные")
+                                        итог = записать AndAlso Вызвать(f, "m_ПроверкаДанных") AndAlso Вызвать(f, "m_СохранитьДанные")
                                     Catch ex As Exception
                                         ошибка = ex
                                     End Try
@@ -60,6 +61,7 @@ Public Class Форма14Tests
                                                   f.txtbox_Выдел.Text = "3"
                                                   f.txtbox_Площадь.Text = "4"
                                               End Sub))
+        Assert.Equal(Drawing.Color.Silver, т.dtGrid.Columns("НаимПороды").DefaultCellStyle.BackColor)
         Dim лесничество As String = т.cmbox_Лесничество.SelectedValue.ToString
         Assert.Equal(1, CInt(Значение("SELECT Count(*) FROM Данные_14ГЛР WHERE КодЛесничества='" & лесничество & "' AND Урочище='Бор' AND Квартал='12' AND Выделы='3' AND Площадь=4")))
         Assert.Equal("Бор", Выбранная(т, "Урочище"))
@@ -90,6 +92,12 @@ Public Class Форма14Tests
                                   End Sub)
         Assert.True(Сохранить(т.btn_Редактировать, Sub(f) f.txtbox_Площадь.Text = "6"))
         Assert.Equal(6.0, CDbl(Значение("SELECT Площадь FROM Данные_14ГЛР WHERE Квартал='1'")))
+        Dim тольконеважные As Object = Nothing
+        Сохранить(т.btn_Редактировать, Sub(f)
+                                           f.cmbox_УчЛесво.SelectedIndex = -1
+                                           тольконеважные = GetType(frmAdd).GetMethod("m_ИзмТолькоНеВажныеЧасти", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {False})
+                                       End Sub, False)
+        Assert.False(тольконеважные)
         Assert.True(Сохранить(т.btn_Редактировать, Sub(f) f.txtbox_Квартал.Text = "9"))
         Assert.Equal(1, CInt(Значение("SELECT Count(*) FROM Данные_14ГЛР")))
         Assert.Equal(6.0, CDbl(Значение("SELECT Площадь FROM Данные_14ГЛР WHERE Квартал='9'")))
@@ -109,6 +117,8 @@ Public Class Форма14Tests
                                       End Sub)
         Next
         Assert.Equal(1, т.dtGrid.SelectedRows.Count)
+        Assert.Equal("2", Выбранная(т, "Выделы"))
+        Сохранить(т.btn_Добавить, Sub(f) f.txtbox_Квартал.Text = "5", False)
         Assert.Equal("2", Выбранная(т, "Выделы"))
         т.btn_УдалитьЗапись.PerformClick()
         Assert.Equal(1, CInt(Значение("SELECT Count(*) FROM Данные_14ГЛР_Плюс")))
