@@ -215,15 +215,18 @@ Module mdlOption
                             queryDeleteImportTables.Connection = con
                             ' Rows with КодВидПраваПользования '4' are kept and all others are
                             ' replaced. With codeLes_file "*" this covers every forestry;
-                            ' otherwise only the file's forestry. The delete and insert run
-                            ' without a transaction, so a failed insert leaves the rows already
-                            ' deleted.
+                            ' otherwise only the file's forestry. The delete and insert share a
+                            ' transaction: a failed insert leaves it uncommitted, and closing the
+                            ' connection brings the deleted rows back.
+                            Dim tran As OleDbTransaction = con.BeginTransaction()
+                            queryDeleteImportTables.Transaction = tran
                             queryDeleteImportTables.CommandText = "DELETE FROM Данные_9ГЛР WHERE (КодВидПраваПользования<>'4') " & IIf(codeLes_file = "*", "", "AND КодЛесничества=?") & ";"
                             If codeLes_file <> "*" Then queryDeleteImportTables.Parameters.AddWithValue("@codeLes", codeLes_file)
                             queryDeleteImportTables.ExecuteNonQuery()
                             queryDeleteImportTables.Parameters.Clear()
                             queryDeleteImportTables.CommandText = String.Format("INSERT INTO Данные_9ГЛР " & strSelect, nameBD)
                             queryDeleteImportTables.ExecuteNonQuery()
+                            tran.Commit()
                             ' Re-reads the table after the insert. importRecord therefore includes
                             ' the kept type-'4' rows and can exceed countNeedRecord.
                             SQLReaderAccess = New OleDbDataAdapter("SELECT * FROM Данные_9ГЛР" & IIf(codeLes_file = "*", "", " WHERE КодЛесничества=?"), con)
