@@ -474,13 +474,14 @@ Module mdlOption
                                     ' "1.0"/"1.1", target columns 14–19 take values shifted from
                                     ' the source. Column 14 gets source column 19, and columns
                                     ' 15..19 get source columns 14..18. Values that read
-                                    ' "True"/"False" keep their type; all others are sent as text.
+                                    ' "True"/"False" keep their type and empty ones stay Null; all
+                                    ' others are sent as text.
                                     If ({"1.0", "1.1"}.Contains(Version_Imp) And (col > 13 And col < 20)) And номерГЛР = "9" Then
 
                                         If col = 14 Then
-                                            query.Parameters.AddWithValue(listParams(col), IIf({"False", "True"}.Contains(tableForImport.Tables(nmTable).Rows(row)(listColNames(19)).ToString), tableForImport.Tables(nmTable).Rows(row)(listColNames(19)), tableForImport.Tables(nmTable).Rows(row)(listColNames(19)).ToString))
+                                            query.Parameters.AddWithValue(listParams(col), IIf({"False", "True", ""}.Contains(tableForImport.Tables(nmTable).Rows(row)(listColNames(19)).ToString), tableForImport.Tables(nmTable).Rows(row)(listColNames(19)), tableForImport.Tables(nmTable).Rows(row)(listColNames(19)).ToString))
                                         ElseIf col > 14 Then
-                                            query.Parameters.AddWithValue(listParams(col), IIf({"False", "True"}.Contains(tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)).ToString), tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)), tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)).ToString))
+                                            query.Parameters.AddWithValue(listParams(col), IIf({"False", "True", ""}.Contains(tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)).ToString), tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)), tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)).ToString))
                                         End If
 
                                     Else
@@ -493,12 +494,12 @@ Module mdlOption
                                             query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", DBNull.Value, tableForImport.Tables(nmTable).Rows(row)(listColNames(col))))
                                         ElseIf tableForImport.Tables(nmTable).Columns(listColNames(col)).DataType.ToString = "System.Int32" Or _
                                         tableForImport.Tables(nmTable).Columns(listColNames(col)).DataType.ToString = "System.Decimal" Then
-                                            query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", DBNull.Value, tableForImport.Tables(nmTable).Rows(row)(listColNames(col))).ToString)
+                                            query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", DBNull.Value, tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString))
 
                                         ElseIf tableForImport.Tables(nmTable).Columns(listColNames(col)).DataType.ToString = "System.Boolean" Then
                                             query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", False, tableForImport.Tables(nmTable).Rows(row)(listColNames(col))))
                                         Else
-                                            query.Parameters.AddWithValue(listParams(col), tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString)
+                                            query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", DBNull.Value, tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString))
                                         End If
                                     End If
 
@@ -526,6 +527,7 @@ Module mdlOption
         Catch ex As Exception
             MsgBox("Ошибка Импорта базы " & номерГЛР & " RALROLIA: " & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "Oшибка")
         Finally
+            connImportBase.Close()
             ' importRecord counts committed inserts and countNeedRecord counts rows read. Both are
             ' reset per file, so this compares only the last file handled. For example, 120 rows
             ' read with a failure on row 50 leaves 49 ≠ 120, and the cancelled-import warning is
