@@ -1578,7 +1578,7 @@ Module mdlOption
         Try
 
             Dim strSQL As String = ""
-            ОчиститьВход("1") 'Очищаем ТАБЛИЦУ Вход
+            If Not ОчиститьВход("1") Then Return False 'Очищаем ТАБЛИЦУ Вход
             Using conChO As OleDbConnection = New OleDbConnection(String.Format(strConnBD, strBD))
 
                 conChO.Open()
@@ -1598,6 +1598,7 @@ Module mdlOption
 
                 Next
                 query.CommandText = String.Format("UPDATE Версия SET ООПТ={0}", IIf(mode, "True", "False"))
+                query.ExecuteNonQuery()
                 conChO.Close()
             End Using
             Return True
