@@ -1001,11 +1001,11 @@ Module mdlOption
     Public Sub CompressFile(sDir As String, sRelativePath As String, zipStream As GZipStream)
         'Compress file name
         Dim chars As Char() = sRelativePath.ToCharArray()
-        ' Record layout: Int32 count of name characters, the characters, Int32 byte count, then
-        ' the file bytes. DecompressFile reads them back in this order.
+        ' Record layout: Int32 count of name characters, the characters (two bytes each), Int32
+        ' byte count, then the file bytes. DecompressFile reads them back in this order.
         zipStream.Write(BitConverter.GetBytes(chars.Length), 0, Marshal.SizeOf(GetType(Int32)))
         For Each c As Char In chars
-            zipStream.Write(BitConverter.GetBytes(c), 0, Marshal.SizeOf(GetType(Char)))
+            zipStream.Write(BitConverter.GetBytes(c), 0, UnicodeEncoding.CharSize)
         Next
 
         'Compress file content
@@ -1018,8 +1018,10 @@ Module mdlOption
     ' Decompress a file or folder
     Public Function DecompressFile(sDir As String, zipStream As GZipStream) As Boolean
         'Decompress file name
-        Dim bytes As Byte() = New Byte(Marshal.SizeOf(GetType(Int32))) {}
-        Dim Readed As Integer = zipStream.Read(bytes, 0, Marshal.SizeOf(GetType(Int32)))
+        ' ReadBytes reads on until it has the count or the stream ends; one Read of a GZipStream
+        ' may return less.
+        Dim bytes As Byte() = New BinaryReader(zipStream).ReadBytes(Marshal.SizeOf(GetType(Int32)))
+        Dim Readed As Integer = bytes.Length
 
         ' Fewer than 4 bytes means the end of the archive. False ends the caller's read loop.
         If Readed < Marshal.SizeOf(GetType(Int32)) Then
@@ -1027,10 +1029,9 @@ Module mdlOption
         End If
 
         Dim iNameLen As Integer = BitConverter.ToInt32(bytes, 0)
-        bytes = New Byte(Marshal.SizeOf(GetType(Char))) {}
         Dim sb As New System.Text.StringBuilder()
         For i As Integer = 0 To iNameLen - 1
-            zipStream.Read(bytes, 0, Marshal.SizeOf(GetType(Char)))
+            bytes = New BinaryReader(zipStream).ReadBytes(UnicodeEncoding.CharSize)
             Dim c As Char = BitConverter.ToChar(bytes, 0)
             sb.Append(c)
         Next
@@ -1038,12 +1039,10 @@ Module mdlOption
 
         'Decompress file content
 
-        bytes = New Byte(Marshal.SizeOf(GetType(Int32))) {}
-        zipStream.Read(bytes, 0, Marshal.SizeOf(GetType(Int32)))
+        bytes = New BinaryReader(zipStream).ReadBytes(Marshal.SizeOf(GetType(Int32)))
         Dim iFileLen As Int32 = BitConverter.ToInt32(bytes, 0)
 
-        bytes = New Byte(iFileLen - 1) {}
-        zipStream.Read(bytes, 0, bytes.Length)
+        bytes = New BinaryReader(zipStream).ReadBytes(iFileLen)
         ' The stored relative path is joined to sDir, and missing folders are created.
         Dim sFilePath As String = System.IO.Path.Combine(sDir, sFileName)
         Dim sFinalDir As String = System.IO.Path.GetDirectoryName(sFilePath)
