@@ -1270,10 +1270,11 @@ Module mdlOption
                         Dim query As OleDb.OleDbCommand = New OleDb.OleDbCommand()
                         query.Connection = con
                         query.Transaction = tran
+                        Dim conSourse As OleDbConnection = Nothing
                         Try
                             Dim strConn As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & .FileName & _
                             ";Extended Properties=""Excel 8.0;HDR=YES;"""
-                            Dim conSourse As OleDbConnection = New OleDbConnection(strConn)
+                            conSourse = New OleDbConnection(strConn)
                             conSourse.Open()
                             Dim fromDic As String
                             Dim toDic As String
@@ -1323,6 +1324,7 @@ Module mdlOption
                             tran.Rollback()
                             MsgBox(ex.Message)
                         Finally
+                            If conSourse IsNot Nothing Then conSourse.Close()
                             con.Close()
                             query.Dispose()
                         End Try
