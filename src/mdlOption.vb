@@ -215,15 +215,18 @@ Module mdlOption
                             queryDeleteImportTables.Connection = con
                             ' Rows with КодВидПраваПользования '4' are kept and all others are
                             ' replaced. With codeLes_file "*" this covers every forestry;
-                            ' otherwise only the file's forestry. The delete and insert run
-                            ' without a transaction, so a failed insert leaves the rows already
-                            ' deleted.
+                            ' otherwise only the file's forestry. The delete and insert share a
+                            ' transaction: a failed insert leaves it uncommitted, and closing the
+                            ' connection brings the deleted rows back.
+                            Dim tran As OleDbTransaction = con.BeginTransaction()
+                            queryDeleteImportTables.Transaction = tran
                             queryDeleteImportTables.CommandText = "DELETE FROM Данные_9ГЛР WHERE (КодВидПраваПользования<>'4') " & IIf(codeLes_file = "*", "", "AND КодЛесничества=?") & ";"
                             If codeLes_file <> "*" Then queryDeleteImportTables.Parameters.AddWithValue("@codeLes", codeLes_file)
                             queryDeleteImportTables.ExecuteNonQuery()
                             queryDeleteImportTables.Parameters.Clear()
                             queryDeleteImportTables.CommandText = String.Format("INSERT INTO Данные_9ГЛР " & strSelect, nameBD)
                             queryDeleteImportTables.ExecuteNonQuery()
+                            tran.Commit()
                             ' Re-reads the table after the insert. importRecord therefore includes
                             ' the kept type-'4' rows and can exceed countNeedRecord.
                             SQLReaderAccess = New OleDbDataAdapter("SELECT * FROM Данные_9ГЛР" & IIf(codeLes_file = "*", "", " WHERE КодЛесничества=?"), con)
@@ -471,13 +474,14 @@ Module mdlOption
                                     ' "1.0"/"1.1", target columns 14–19 take values shifted from
                                     ' the source. Column 14 gets source column 19, and columns
                                     ' 15..19 get source columns 14..18. Values that read
-                                    ' "True"/"False" keep their type; all others are sent as text.
+                                    ' "True"/"False" keep their type and empty ones stay Null; all
+                                    ' others are sent as text.
                                     If ({"1.0", "1.1"}.Contains(Version_Imp) And (col > 13 And col < 20)) And номерГЛР = "9" Then
 
                                         If col = 14 Then
-                                            query.Parameters.AddWithValue(listParams(col), IIf({"False", "True"}.Contains(tableForImport.Tables(nmTable).Rows(row)(listColNames(19)).ToString), tableForImport.Tables(nmTable).Rows(row)(listColNames(19)), tableForImport.Tables(nmTable).Rows(row)(listColNames(19)).ToString))
+                                            query.Parameters.AddWithValue(listParams(col), IIf({"False", "True", ""}.Contains(tableForImport.Tables(nmTable).Rows(row)(listColNames(19)).ToString), tableForImport.Tables(nmTable).Rows(row)(listColNames(19)), tableForImport.Tables(nmTable).Rows(row)(listColNames(19)).ToString))
                                         ElseIf col > 14 Then
-                                            query.Parameters.AddWithValue(listParams(col), IIf({"False", "True"}.Contains(tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)).ToString), tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)), tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)).ToString))
+                                            query.Parameters.AddWithValue(listParams(col), IIf({"False", "True", ""}.Contains(tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)).ToString), tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)), tableForImport.Tables(nmTable).Rows(row)(listColNames(col - 1)).ToString))
                                         End If
 
                                     Else
@@ -490,12 +494,12 @@ Module mdlOption
                                             query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", DBNull.Value, tableForImport.Tables(nmTable).Rows(row)(listColNames(col))))
                                         ElseIf tableForImport.Tables(nmTable).Columns(listColNames(col)).DataType.ToString = "System.Int32" Or _
                                         tableForImport.Tables(nmTable).Columns(listColNames(col)).DataType.ToString = "System.Decimal" Then
-                                            query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", DBNull.Value, tableForImport.Tables(nmTable).Rows(row)(listColNames(col))).ToString)
+                                            query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", DBNull.Value, tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString))
 
                                         ElseIf tableForImport.Tables(nmTable).Columns(listColNames(col)).DataType.ToString = "System.Boolean" Then
                                             query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", False, tableForImport.Tables(nmTable).Rows(row)(listColNames(col))))
                                         Else
-                                            query.Parameters.AddWithValue(listParams(col), tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString)
+                                            query.Parameters.AddWithValue(listParams(col), IIf(tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString = "", DBNull.Value, tableForImport.Tables(nmTable).Rows(row)(listColNames(col)).ToString))
                                         End If
                                     End If
 
@@ -523,6 +527,7 @@ Module mdlOption
         Catch ex As Exception
             MsgBox("Ошибка Импорта базы " & номерГЛР & " RALROLIA: " & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "Oшибка")
         Finally
+            connImportBase.Close()
             ' importRecord counts committed inserts and countNeedRecord counts rows read. Both are
             ' reset per file, so this compares only the last file handled. For example, 120 rows
             ' read with a failure on row 50 leaves 49 ≠ 120, and the cancelled-import warning is
@@ -996,11 +1001,11 @@ Module mdlOption
     Public Sub CompressFile(sDir As String, sRelativePath As String, zipStream As GZipStream)
         'Compress file name
         Dim chars As Char() = sRelativePath.ToCharArray()
-        ' Record layout: Int32 count of name characters, the characters, Int32 byte count, then
-        ' the file bytes. DecompressFile reads them back in this order.
+        ' Record layout: Int32 count of name characters, the characters (two bytes each), Int32
+        ' byte count, then the file bytes. DecompressFile reads them back in this order.
         zipStream.Write(BitConverter.GetBytes(chars.Length), 0, Marshal.SizeOf(GetType(Int32)))
         For Each c As Char In chars
-            zipStream.Write(BitConverter.GetBytes(c), 0, Marshal.SizeOf(GetType(Char)))
+            zipStream.Write(BitConverter.GetBytes(c), 0, UnicodeEncoding.CharSize)
         Next
 
         'Compress file content
@@ -1013,8 +1018,10 @@ Module mdlOption
     ' Decompress a file or folder
     Public Function DecompressFile(sDir As String, zipStream As GZipStream) As Boolean
         'Decompress file name
-        Dim bytes As Byte() = New Byte(Marshal.SizeOf(GetType(Int32))) {}
-        Dim Readed As Integer = zipStream.Read(bytes, 0, Marshal.SizeOf(GetType(Int32)))
+        ' ReadBytes reads on until it has the count or the stream ends; one Read of a GZipStream
+        ' may return less.
+        Dim bytes As Byte() = New BinaryReader(zipStream).ReadBytes(Marshal.SizeOf(GetType(Int32)))
+        Dim Readed As Integer = bytes.Length
 
         ' Fewer than 4 bytes means the end of the archive. False ends the caller's read loop.
         If Readed < Marshal.SizeOf(GetType(Int32)) Then
@@ -1022,10 +1029,9 @@ Module mdlOption
         End If
 
         Dim iNameLen As Integer = BitConverter.ToInt32(bytes, 0)
-        bytes = New Byte(Marshal.SizeOf(GetType(Char))) {}
         Dim sb As New System.Text.StringBuilder()
         For i As Integer = 0 To iNameLen - 1
-            zipStream.Read(bytes, 0, Marshal.SizeOf(GetType(Char)))
+            bytes = New BinaryReader(zipStream).ReadBytes(UnicodeEncoding.CharSize)
             Dim c As Char = BitConverter.ToChar(bytes, 0)
             sb.Append(c)
         Next
@@ -1033,12 +1039,10 @@ Module mdlOption
 
         'Decompress file content
 
-        bytes = New Byte(Marshal.SizeOf(GetType(Int32))) {}
-        zipStream.Read(bytes, 0, Marshal.SizeOf(GetType(Int32)))
+        bytes = New BinaryReader(zipStream).ReadBytes(Marshal.SizeOf(GetType(Int32)))
         Dim iFileLen As Int32 = BitConverter.ToInt32(bytes, 0)
 
-        bytes = New Byte(iFileLen - 1) {}
-        zipStream.Read(bytes, 0, bytes.Length)
+        bytes = New BinaryReader(zipStream).ReadBytes(iFileLen)
         ' The stored relative path is joined to sDir, and missing folders are created.
         Dim sFilePath As String = System.IO.Path.Combine(sDir, sFileName)
         Dim sFinalDir As String = System.IO.Path.GetDirectoryName(sFilePath)
@@ -1266,10 +1270,11 @@ Module mdlOption
                         Dim query As OleDb.OleDbCommand = New OleDb.OleDbCommand()
                         query.Connection = con
                         query.Transaction = tran
+                        Dim conSourse As OleDbConnection = Nothing
                         Try
                             Dim strConn As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & .FileName & _
                             ";Extended Properties=""Excel 8.0;HDR=YES;"""
-                            Dim conSourse As OleDbConnection = New OleDbConnection(strConn)
+                            conSourse = New OleDbConnection(strConn)
                             conSourse.Open()
                             Dim fromDic As String
                             Dim toDic As String
@@ -1319,6 +1324,7 @@ Module mdlOption
                             tran.Rollback()
                             MsgBox(ex.Message)
                         Finally
+                            If conSourse IsNot Nothing Then conSourse.Close()
                             con.Close()
                             query.Dispose()
                         End Try
@@ -1573,7 +1579,7 @@ Module mdlOption
         Try
 
             Dim strSQL As String = ""
-            ОчиститьВход("1") 'Очищаем ТАБЛИЦУ Вход
+            If Not ОчиститьВход("1") Then Return False 'Очищаем ТАБЛИЦУ Вход
             Using conChO As OleDbConnection = New OleDbConnection(String.Format(strConnBD, strBD))
 
                 conChO.Open()
@@ -1593,6 +1599,7 @@ Module mdlOption
 
                 Next
                 query.CommandText = String.Format("UPDATE Версия SET ООПТ={0}", IIf(mode, "True", "False"))
+                query.ExecuteNonQuery()
                 conChO.Close()
             End Using
             Return True
