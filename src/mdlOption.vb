@@ -1145,7 +1145,7 @@ Module mdlOption
         Try
             If System.IO.File.Exists(nameFile) Then
                 For Each clProcess As Process In Process.GetProcessesByName("notepad")
-                    clProcess.Kill()
+                    If InStr(clProcess.MainWindowTitle, System.IO.Path.GetFileNameWithoutExtension(nameFile)) > 0 Then clProcess.Kill()
                 Next
                 System.IO.File.Delete(nameFile)
             End If

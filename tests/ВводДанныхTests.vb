@@ -157,9 +157,7 @@ Public Class ВводДанныхTests
         Assert.Contains(правило, File.ReadAllText(fileErrors, Text.Encoding.GetEncoding(1251)))
         Строка("КодВидыМероприятий", меньший)("ОбъёмВыполнение") = 2
         ' Блокнот пользователя с другим текстом остаётся открытым, когда протокол пишется заново.
-        Dim блокнот = Path.Combine(Path.GetTempPath(), "notepad")
-        File.Copy("/bin/sleep", блокнот, True)
-        Using другой = Diagnostics.Process.Start(блокнот, "60")
+        Using другой = ЧужойБлокнот()
             ввод.checkData()
             Assert.False(другой.WaitForExit(500))
             другой.Kill()

@@ -60,7 +60,11 @@ Public Class ГлавноеОкноTests
         Dim окно = Запустить("9")
         окно.btn_Подтвердить.PerformClick()
         File.WriteAllText(fileErrors, "ошибки")
-        окно.Close()
+        Using другой = ЧужойБлокнот()
+            окно.Close()
+            Assert.False(другой.WaitForExit(500))
+            другой.Kill()
+        End Using
         Assert.False(File.Exists(fileErrors))
         Assert.False(File.Exists(strBD.Replace(".mdb", "_Temp.mdb")))
         Assert.Equal(1, CInt(Значение("SELECT Count(*) FROM Вход")))

@@ -59,6 +59,13 @@ Module Программа
         Return окно
     End Function
 
+    ''' <summary>Блокнот пользователя с другим текстом: процесс с именем notepad (копия sleep на минуту).</summary>
+    Function ЧужойБлокнот() As Diagnostics.Process
+        Dim блокнот = Path.Combine(Path.GetTempPath(), "notepad")
+        File.Copy("/bin/sleep", блокнот, True)
+        Return Diagnostics.Process.Start(блокнот, "60")
+    End Function
+
     ''' <summary>Выполняет запрос SQLite к базе программы и возвращает первое значение.</summary>
     Function Значение(ByVal sql As String) As Object
         Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & strBD.Replace("\", "/"))
