@@ -317,6 +317,7 @@ Partial Module L_Отчёты
             ' Any error ends the whole run. In batch mode, districts saved before the error keep
             ' their files.
             con.Close()
+            L_Выполнение_ПБ.Close()
             MsgBox(ex.Message)
             L_program.KillKillEXCEL()
         End Try

@@ -16,6 +16,7 @@ Partial Module L_Отчёты
             Dim myWrkBk_PATH As String = curr_dir + "\Шаблоны\" + Shablon_GLR_lesn 'Формируем имя файла, путь к файлу
             If FileSystem.Dir(myWrkBk_PATH) = "" Then
                 MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn)
+                cn.Close()
                 Exit Sub
             End If
             L_СозданиеПапки() 'Создание папки
@@ -23,6 +24,7 @@ Partial Module L_Отчёты
             ' stops here before Excel is started.
             If mySub = "" Or myLesn = "" Then
                 MsgBox("Не указан субъект или лесничество для формирования отчёта!!!")
+                cn.Close()
                 Exit Sub
             End If
             Dim objApp = CreateObject("Excel.Application")
@@ -159,9 +161,10 @@ Partial Module L_Отчёты
 
             MsgBox("Файлы сохранены в папку " & IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now))
         Catch ex As Exception
-            ' On any error the connection is closed and the message is shown. Files already saved
-            ' stay in place.
+            ' On any error the connection and the progress form are closed and the message is
+            ' shown. Files already saved stay in place.
             cn.Close()
+            L_Выполнение_ПБ.Close()
             MsgBox(ex.Message)
             KillKillEXCEL() 'Удаляем ХВОСТЫ
         End Try

@@ -22,6 +22,7 @@ Partial Module L_Отчёты
 		'Проверка наличия шаблона
 			If Dir(path_shablon) = "" Then
 				MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_sub)
+				conn.Close()
 				Exit Sub
 			End If
 		'"Процесс" проверки и создания папки "Выходные документы"
@@ -29,6 +30,7 @@ Partial Module L_Отчёты
 		'Проверка если нет субъекта
 			If mySub = "" Then
 				MsgBox("Не указан субъект  для формирования отчёта!!!")
+				conn.Close()
 				Exit Sub
 			End If
 		'Создание Excel - объекта
@@ -113,6 +115,7 @@ Partial Module L_Отчёты
 			L_Выполнение_ПБ.Close()
 		Catch ex As Exception
 			conn.Close()
+			L_Выполнение_ПБ.Close()
 			MsgBox(ex.Message)
 			Call KillKillEXCEL()
 		End Try
@@ -139,6 +142,7 @@ Partial Module L_Отчёты
 		'Проверка наличия шаблона
 			If Dir(path_shablon) = "" Then
 				MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_sub)
+				conn.Close()
 				Exit Sub
 			End If
 		'"Процесс" проверки и создания папки "Выходные документы"
@@ -146,6 +150,7 @@ Partial Module L_Отчёты
 		'Проверка если нет субъекта
 			If mySub = "" Then
 				MsgBox("Не указан субъект  для формирования отчёта!!!")
+				conn.Close()
 				Exit Sub
 			End If
 		'Создание Excel - объекта
@@ -209,6 +214,7 @@ Partial Module L_Отчёты
 			L_Выполнение_ПБ.Close()
 		Catch ex As Exception
 			conn.Close()
+			L_Выполнение_ПБ.Close()
 			MsgBox(ex.Message)
 			Call KillKillEXCEL()
 		End Try

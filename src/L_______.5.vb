@@ -213,6 +213,7 @@ Partial Module L_Отчёты
         Catch ex As Exception
 
             L_Connection_8_Свод.Close()
+            L_Выполнение_ПБ.Close()
             MsgBox(ex.Message)
 
             Call KillKillEXCEL()

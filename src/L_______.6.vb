@@ -165,6 +165,7 @@ Partial Module L_Отчёты
 
         Catch myerror As Exception
             cn.close
+            L_Выполнение_ПБ.Close()
             MsgBox(myerror.Message)
             ' On any error the report is not saved, and Excel processes are ended.
             KillKillEXCEL()

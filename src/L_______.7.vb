@@ -193,6 +193,7 @@ Partial Module L_Отчёты
 
         Catch ex As Exception
             conn.Close()
+            L_Выполнение_ПБ.Close()
 
             MsgBox(ex.Message)
             KillKillEXCEL()

@@ -152,6 +152,7 @@ Partial Module L_Отчёты
 
         Catch ex As System.Exception
             con.Close()
+            L_Выполнение_ПБ.Close()
             MsgBox(ex.Message)
             Call KillKillEXCEL()
         End Try

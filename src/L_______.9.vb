@@ -33,6 +33,7 @@ Partial Module L_Отчёты
             ' Dir returns an empty string when the template is not found.
             If Dir(myPathConst) = "" Then
                 MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn)
+                conn.Close()
                 Exit Sub
             End If
             Call L_СозданиеПапки()
@@ -41,6 +42,7 @@ Partial Module L_Отчёты
             ' behind.
             If mySub = "" Or myLesn = "" Then
                 MsgBox("Не указан субъект или лесничество для формирования отчёта!!!")
+                conn.Close()
                 Exit Sub
             End If
             XL = CreateObject("Excel.Application")
@@ -215,6 +217,7 @@ Partial Module L_Отчёты
             MsgBox("Файлы сохранены в папку " & Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now()) & "_" & Month(Now()) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now()), vbOKOnly)
         Catch ex As Exception
             conn.Close()
+            L_Выполнение_ПБ.Close()
             MsgBox(ex.Message)
             KillKillEXCEL()
         End Try

@@ -45,6 +45,7 @@ Module L_program
             Return Get_Column
 
         Catch ex As Exception
+            cn.Close()
             MsgBox(ex.Message)
 
 
@@ -327,7 +328,7 @@ Module L_program
         Dim h As Integer
 
         pathFolder = System.IO.Directory.GetCurrentDirectory() _
-                    & Year(Now) & "_" & Month(Now) & _
+                    & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & _
                         "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 
         'Проверяем наличее подпапки

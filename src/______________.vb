@@ -29,11 +29,13 @@ Partial Module L_Отчёты
             ' Excel is started.
             If Dir(myShablon) = "" Then  'если в текущей папке нету шаблона
                 MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn)
+                cnBD.Close()
                 Exit Sub
             End If
             L_СозданиеПапки()  '# СОЗДАНИЕ ПАПКИ, если её не существует
             If mySub = "" Or myLesn = "" Then
                 MsgBox("Не указан субъект или лесничество для формирования отчёта!!!")
+                cnBD.Close()
                 Exit Sub
             Else
 
@@ -270,6 +272,7 @@ Partial Module L_Отчёты
             Exit Sub
         Catch ex As System.Exception
             cnBD.Close()
+            L_Выполнение_ПБ.Close()
             MsgBox(ex.Message)
             L_program.KillKillEXCEL()
             Exit Sub
