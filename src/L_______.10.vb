@@ -28,6 +28,7 @@ Partial Module L_Отчёты
             ' generated without the template.
             If Dir(pathRazmetka) = "" Then    'файл отсутствует
                 MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn)
+                cnAdo.Close()
 
             Else    'файл существует
 
@@ -36,6 +37,7 @@ Partial Module L_Отчёты
                 'умолчания
                 If mySub = "" Or myLesn = "" Then
                     MsgBox("Не указан субъект или лесничество для формирования отчёта!!!")
+                    cnAdo.Close()
                     Exit Sub
                 End If
 
@@ -174,6 +176,7 @@ Partial Module L_Отчёты
                     Sql = "SELECT ПериодОтчета.ДатаОтчета FROM ПериодОтчета;"
                     cmd = New OleDb.OleDbCommand(Sql, cnAdo)
                     rdr = cmd.ExecuteReader
+                    rdr.Close()
 
                     myWS = oExcel.ActiveWorkbook.Sheets("8-RALROLIA_лесничество")
                     myWS.select()
@@ -225,8 +228,10 @@ Partial Module L_Отчёты
             End If
 
         Catch ex As Exception
-            ' On any error the connection is closed and the message is shown.
+            ' On any error the connection and the progress form are closed and the message is
+            ' shown.
             cnAdo.Close()
+            L_Выполнение_ПБ.Close()
             MsgBox(ex.Message)
             L_Program.KillKillEXCEL()
         End Try

@@ -68,6 +68,7 @@ Partial Module L_Отчёты
             ' ищем в текущей директории (в списке файлов в папке) шаблон отчёта
             If VB.Dir(NameF) = "" Then
                 MsgBox("В текущей директории не найден файл шаблона " + myString)
+                con.Close()
                 Exit Sub
             End If
             '--проверка наличия папки с выходными документами и создание её при отсутствии
@@ -76,6 +77,7 @@ Partial Module L_Отчёты
 
             If mySub = "" Or myLesn = "" Then
                 MsgBox("Не указан субъект или лесничество для формирования отчёта!!!")
+                con.Close()
                 Exit Sub
             End If
             ' Single quotes are doubled because both codes go into SQL string literals below.
@@ -244,6 +246,7 @@ Partial Module L_Отчёты
                 ssl = "SELECT ПериодОтчета.ДатаОтчета FROM ПериодОтчета;"
                 cmd = New OleDbCommand(ssl, con)
                 rdr = cmd.ExecuteReader
+                rdr.Close()
                 myWS = myApp.ActiveWorkbook.Sheets("4-RALROLIA_лесничество")
                 myWS.select()
                 '--------------------------

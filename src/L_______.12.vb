@@ -44,12 +44,12 @@ Partial Module L_Отчёты
             myDir = System.IO.Directory.GetCurrentDirectory()
             ooo = myDir + "\Шаблоны\" + Shablon_GLR_lesn
 
-            If Dir(ooo) = "" Then MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn) : Exit Sub
+            If Dir(ooo) = "" Then MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn) : CnBD.Close() : Exit Sub
             L_СозданиеПапки()                               ' проверка наличия папок куда сохраняются данные
 
             ' This check runs after the output folders are created, so a rejected call can still
             ' create folders.
-            If mySub = "" Or myLesn = "" Then MsgBox("Не указан субъект или лесничество для формирования отчёта!!!") : Exit Sub
+            If mySub = "" Or myLesn = "" Then MsgBox("Не указан субъект или лесничество для формирования отчёта!!!") : CnBD.Close() : Exit Sub
             ' Excel is started only after the template and argument checks pass, so those early
             ' exits leave no Excel instance behind.
             myExcelWork = CreateObject("Excel.Application") ' получаем ссылку на приложение
@@ -219,6 +219,7 @@ Partial Module L_Отчёты
                 strSQL = "SELECT ПериодОтчета.ДатаОтчета FROM ПериодОтчета;"
                 cmd2 = New OleDbCommand(strSQL, CnBD)
                 rdr = cmd2.ExecuteReader
+                rdr.Close()
 
                 myWS = myExcelWork.ActiveWorkbook.Sheets("4-RALROLIA_лесничество")
                 myWS.select()                                        ' выбор активного листа
@@ -294,6 +295,7 @@ Partial Module L_Отчёты
         Catch ex As Exception
             ' On error the Excel instance is not quit through Quit here; only KillKillEXCEL runs.
             CnBD.Close()
+            L_Выполнение_ПБ.Close()
             MsgBox(ex.Message)
             KillKillEXCEL()
         End Try

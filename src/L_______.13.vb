@@ -130,6 +130,7 @@ Partial Module L_Отчёты
                 SQLText = "SELECT ПериодОтчета.ДатаОтчета FROM ПериодОтчета;" 'Формирование текста запроса
                 cmd = New OleDb.OleDbCommand(SQLText, cn) 'выгрузка резульатата запроса в переменную
                 rdr = cmd.ExecuteReader 'Читаем данные
+                rdr.Close()
                 myWS = objApp.ActiveWorkbook.Sheets("15-RALROLIA_лесничество") 'Активный лист
                 myWS.select 'Переход на лист
                 myWS.cells(9, 3).value = Субъект

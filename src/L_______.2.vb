@@ -23,12 +23,12 @@ Partial Module L_Отчёты
             Dim myPath As String = System.IO.Directory.GetCurrentDirectory 'Полный путь для сохранения отчётов 
             Dim fullName As String = myPath & "\Шаблоны\" & Shablon_GLR_lesn 'Полный путь для шаблона отчётов
             ' The template must exist before Excel is started, otherwise the procedure ends here.
-            If Dir(fullName) = "" Then MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn) : Exit Sub
+            If Dir(fullName) = "" Then MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn) : myConnection.Close() : Exit Sub
             Call L_program.L_СозданиеПапки() 'создание папки сохранения отчетов за период
             ' "*" as the forestry code selects every forestry of the subject. An empty subject or
             ' forestry stops the report.
             If mySub = "" Or myLesn = "" Then   ' Проверка на наличие субъекта и лесничества
-                MsgBox("Не указан субъект или лесничество для формирования отчёта!!!") : Exit Sub
+                MsgBox("Не указан субъект или лесничество для формирования отчёта!!!") : myConnection.Close() : Exit Sub
             End If
             ' Doubling single quotes keeps the codes valid inside the quoted SQL literals below.
             Dim mySubSQL As String = Replace(mySub, "'", "''") 'код субъекта для SQL запроса
@@ -92,8 +92,8 @@ Partial Module L_Отчёты
                             "((Словарь_Лесничеств.КодСубъектаРФ)='" & mySubSQL & "'));"
                     myCommandForm14 = New OleDbCommand(mySQL, myConnection) 'Объявление запроса SQL
                     myRdrForm14 = myCommandForm14.ExecuteReader
-                    ' If the dictionary has no row for this code, myName2 keeps its previous
-                    ' value.
+                    ' If the dictionary has no row for this code, the name stays empty.
+                    myName2 = ""
                     While myRdrForm14.Read()            ' Выборка переменных по SQL запросу
                         myName2 = myRdrForm14(0)
                     End While

@@ -34,6 +34,7 @@ Partial Module L_Отчёты
             Dim myShablon As String = myDir & "\Шаблоны\" & Shablon_GLR_sub
             If Dir(myShablon) = "" Then
                 MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_sub)
+                con14.Close()
                 Exit Sub
             Else
                 ' создание папки вывода при необходимости
@@ -41,6 +42,7 @@ Partial Module L_Отчёты
 
                 If mySub = "" Then
                     MsgBox("Не указан субъект  для формирования отчёта!!!")
+                    con14.Close()
                     Exit Sub
                 End If
 
@@ -66,7 +68,7 @@ Partial Module L_Отчёты
                 myRec.Close()
 
                 ' количество лесничеств 
-                mySql = "SELECT DISTINCT Словарь_Лесничеств.НаименованиеЛесничества " & _
+                mySql = "SELECT DISTINCT Данные_14ГЛР.КодЛесничества, Словарь_Лесничеств.НаименованиеЛесничества " & _
                                 " FROM Данные_14ГЛР INNER JOIN Словарь_Лесничеств ON (Данные_14ГЛР.КодЛесничества = Словарь_Лесничеств.КодЛесничества) AND (Данные_14ГЛР.КодСубъектаРФ = Словарь_Лесничеств.КодСубъектаРФ) " & _
                                 " WHERE ( ((Данные_14ГЛР.КодСубъектаРФ)='" & mySubSql & "'));"
                 cmd14 = New OleDbCommand(mySql, con14)
@@ -116,6 +118,7 @@ Partial Module L_Отчёты
 
                     cmd14 = New OleDbCommand(String.Format(mySql, mySubSql, myStr2), con14)
                     myRec = cmd14.ExecuteReader
+                    myRec.Close()
 
 
                     ' т.к. в исходном запросе все выборки сгруппированны, а в шаблоне не все вводятся в сводную таблицу (например, земли сельхоз назначения) то сначала нужно сделать вставку строк по количеству
@@ -132,9 +135,8 @@ Partial Module L_Отчёты
                     End If
 
 
-                    ' The block count used for the row insertion came from distinct forestry
-                    ' names, while this loop runs once per distinct forestry code. If two codes
-                    ' share a name, more 10-row blocks are written than rows were inserted.
+                    ' The block count used for the row insertion came from the same distinct
+                    ' forestry codes that this loop runs over, one 10-row block each.
                     mySql = "SELECT DISTINCT Данные_14ГЛР.КодЛесничества, Словарь_Лесничеств.НаименованиеЛесничества " & _
                             " FROM Данные_14ГЛР INNER JOIN Словарь_Лесничеств ON (Данные_14ГЛР.КодЛесничества = Словарь_Лесничеств.КодЛесничества) AND (Данные_14ГЛР.КодСубъектаРФ = Словарь_Лесничеств.КодСубъектаРФ) " & _
                             " WHERE ( ((Данные_14ГЛР.КодСубъектаРФ)='" & mySubSql & "')) order by  Данные_14ГЛР.КодЛесничества;"

@@ -58,6 +58,7 @@ Partial Module L_Отчёты
             ' Проверка наличие шаблона
             If Dir(sTFileXLS) = "" Then
                 MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_sub)
+                L_Connection_8_Свод.Close()
                 Exit Sub
             End If
 
@@ -70,6 +71,7 @@ Partial Module L_Отчёты
             '--------------------------------------------------------------
             If mySub = "" Then
                 MsgBox("Не указан субъект  для формирования отчёта!!!")
+                L_Connection_8_Свод.Close()
                 Exit Sub
             End If
 

@@ -29,6 +29,7 @@ Partial Module L_Отчёты
             namefile = PathShablon & "\Шаблоны\" & nameFileShablon
             If Dir(namefile) = "" Then
                 MsgBox("В текущей директории не найден файл шаблона " & nameFileShablon)
+                cn.Close()
                 Exit Sub
             End If
 
@@ -36,6 +37,7 @@ Partial Module L_Отчёты
 
             If mySub = "" Then
                 MsgBox("Не указан субъект  для формирования отчёта!!!")
+                cn.Close()
                 Exit Sub
             End If
 

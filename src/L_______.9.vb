@@ -174,6 +174,7 @@ Partial Module L_Отчёты
                 strSQL = "SELECT ПериодОтчета.ДатаОтчета FROM ПериодОтчета;"
                 myCmd = New OleDbCommand(strSQL, conn)
                 rdr = myCmd.ExecuteReader()
+                rdr.Close()
                 myWS = XL.ActiveWorkbook.Sheets("16-RALROLIA_лесничество")
                 myWS.select()
                 myWS.cells(9, 3).value = mySubMame

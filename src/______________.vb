@@ -197,6 +197,7 @@ Partial Module L_Отчёты
                     mySQLStr = "SELECT ПериодОтчета.ДатаОтчета FROM ПериодОтчета;"
                     myCmd = New OleDb.OleDbCommand(mySQLStr, cnBD)
                     rdr = myCmd.ExecuteReader
+                    rdr.Close()
 
                     myWS = oExcel.ActiveWorkbook.Sheets("9-RALROLIA_лесничество")  'задаём имя рабочего листа шаблона
                     myWS.select()
