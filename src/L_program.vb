@@ -211,9 +211,10 @@ Module L_program
         Catch ex As Exception
 
             CFRXLOut = False
-            ' On failure the connection is closed and the function returns False after showing the
-            ' message.
-            MyConn.Close()
+            ' On failure an open recordset and connection are closed (closing one that never opened
+            ' would raise again) and the function returns False after showing the message.
+            If MyRS IsNot Nothing AndAlso MyRS.State <> 0 Then MyRS.Close()
+            If MyConn.State <> 0 Then MyConn.Close()
 
             MsgBox(ex.Message)
 

@@ -6,14 +6,19 @@ Namespace Global.ADODB
     Public Class Connection
         Public Property ConnectionString As String
         Friend Connection As System.Data.OleDb.OleDbConnection
+        ''' <summary>1 while open, 0 when closed, as ADODB's ObjectStateEnum.</summary>
+        Public Property State As Integer
 
         Public Sub Open()
             Connection = New System.Data.OleDb.OleDbConnection(ConnectionString)
             Connection.Open()
+            State = 1
         End Sub
 
         Public Sub Close()
-            If Connection IsNot Nothing Then Connection.Close()
+            If State = 0 Then Throw New InvalidOperationException("Operation is not allowed when the object is closed.")
+            Connection.Close()
+            State = 0
         End Sub
     End Class
 
@@ -26,7 +31,11 @@ Namespace Global.ADODB
             Using adapter As New System.Data.OleDb.OleDbDataAdapter(sql, activeConnection.Connection)
                 adapter.Fill(Rows)
             End Using
+            State = 1
         End Sub
+
+        ''' <summary>1 while open, 0 when closed.</summary>
+        Public Property State As Integer
 
         Public ReadOnly Property RecordCount As Integer
             Get
@@ -35,6 +44,7 @@ Namespace Global.ADODB
         End Property
 
         Public Sub Close()
+            State = 0
         End Sub
     End Class
 
