@@ -111,8 +111,8 @@ Partial Module L_Отчёты
                         mySQL = "SELECT  Sum(Данные_14ГЛР.Площадь) AS [Sum-Площадь] " & _
                                 " FROM Данные_14ГЛР " & _
                                 " WHERE (((Данные_14ГЛР.КодСубъектаРФ)='" & mySubSQL & "') AND ((Данные_14ГЛР.КодЛесничества)='" & myKodLesn & "'));"
-                        ' Per the existing comments, the query result is written starting at row
-                        ' 21, column 6. The name goes in column 1 of the same row.
+                        ' The query result is written starting at row 21, column 6. The name goes in
+                        ' column 1 of the same row.
                         Call CFRXLOut(myWS, mySQL, 21, 6)  'итог по лесничеству
                         myWS.cells(21, 6).font.bold = True
                         myWS.cells(21, 1).value = myName2

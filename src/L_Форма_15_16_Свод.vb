@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Data.OleDb
 
 Partial Module L_Отчёты
-#Region "8. Выходные формы"
+#Region "Выходные формы"
 	'Форма № 16/1-RALROLIA_сv. Свод к форме № 16-RALROLIA по субъекту
 	Public Sub L_Форма_16_Свод(ByVal mySub As String)
 		Dim conn As OleDbConnection = New OleDbConnection

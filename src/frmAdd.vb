@@ -114,7 +114,7 @@ Public Class frmAdd
         End If
     End Sub
 
-#Region "Функция 1. Вывести название полей в соответствии с контекстом формы- Добавить, или Редактировать"
+#Region "Вывести название полей в соответствии с контекстом формы- Добавить, или Редактировать"
     Private Function m_ВидФормы() As Boolean
         Try
             Dim index As List(Of Integer)
@@ -164,7 +164,7 @@ Public Class frmAdd
     End Function
 #End Region
 
-#Region "Функция 2. m_УчЛесничество- выбрать из словаря УчЛесничество definition"
+#Region "m_УчЛесничество- выбрать из словаря УчЛесничество"
     Private Sub m_УчЛесничество()
         Try
 
@@ -186,7 +186,7 @@ Public Class frmAdd
     End Sub
 #End Region
 
-#Region "Функция 4. m_ЗагрузитьСписки definition"
+#Region "m_ЗагрузитьСписки"
     Private Sub m_ЗагрузитьСписки()
         Try
             Dim lst_ctrls = New List(Of ComboBox)   '-combobox
@@ -232,7 +232,7 @@ Public Class frmAdd
     End Sub
 #End Region
 
-#Region "Функция 5. m_ЗаполПоля definition"
+#Region "m_ЗаполПоля"
     Private Sub m_ЗаполПоля()
         Try
             ' Needs a selected row in the parent grid. Cells 6 to 9 are district, tract, block and
@@ -257,7 +257,7 @@ Public Class frmAdd
     End Sub
 #End Region
 
-#Region "Функция 6. m_ПроверкаДанных definition"
+#Region "m_ПроверкаДанных"
     Private Function m_ПроверкаДанных() As Boolean
         Try
             Dim poleString As String = ""
@@ -296,7 +296,7 @@ Public Class frmAdd
     End Function
 #End Region
 
-#Region "Функция 7. Проверка неважных частей definition"
+#Region "Проверка неважных частей"
     ''' <summary>
     ''' Returns True only when the location, district and object or species on the form all equal
     ''' the selected grid row. Any exception returns False, which sends an edit down the
@@ -326,7 +326,7 @@ Public Class frmAdd
     End Function
 #End Region
 
-#Region "Функция 8. m_СохранитьДанные definition"
+#Region "m_СохранитьДанные"
     Private Function m_СохранитьДанные() As Boolean
 
         Dim tbl_Name = "Данные_14ГЛР" & IIf(modeF = "2", "_Плюс", "")
@@ -549,7 +549,7 @@ Public Class frmAdd
     End Sub
 #End Region
 
-#Region "Функция 9. m_НайтиВсеControl definition"
+#Region "m_НайтиВсеControl"
     ''' <summary>
     ''' Matches the exact type only, so subclasses are skipped. The same list is filled recursively
     ''' and returned.
