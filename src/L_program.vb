@@ -278,7 +278,6 @@ Module L_program
         Dim pathNameFolder As String
         Dim nameFolder As String
         Dim h As Integer
-        Dim VbMsg As Integer
 
         'Сгенерируем имя папки
         pathProject = System.IO.Directory.GetCurrentDirectory()
@@ -326,7 +325,6 @@ Module L_program
 
         Dim pathFolder As String
         Dim pathNameFolder As String
-        Dim h As Integer
 
         pathFolder = System.IO.Directory.GetCurrentDirectory() _
                     & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & _

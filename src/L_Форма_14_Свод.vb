@@ -13,13 +13,10 @@ Partial Module L_Отчёты
         Try
             Dim mySql As String = "" ' строка запроса
             Dim myRow As Integer = 14
-            Dim CountLes As Integer = 1
             Dim myCount As Integer = 0
-            Dim myCount2 As Integer = 0
             Dim cmd14 As New OleDbCommand
 
             Dim myName As String = ""
-            Dim Моя_Таб_фом As String = ""
             Dim sFileName As String = ""
             Dim pech_Les As String
             Dim myStr2 As String = "" ' строка запроса

@@ -13,8 +13,6 @@ Partial Module L_Отчёты
 
         Try
             Dim mySQL As String = "" 'Переменная строки SQL запроса
-            Dim imyLesnForm14 As Integer = 14 'строка счётчика форм отчётности
-            Dim imyStr As Integer = 1 'строка таблицы в 14 форме отчётности
             Dim myCommandForm14 As New OleDb.OleDbCommand 'Объявление переменной запроса
             Dim myName As String = "" 'Переменная наименование КодСубъектаРФ 
             Dim myName2 As String = "" 'Переменная наименование Учреждения лесного хозяйства

@@ -10,11 +10,8 @@ Partial Module L_Отчёты
 		conn.Open()
 		Try
 			Dim cmd_select As String = ""
-			Dim i As Integer = 14
-			Dim n As Integer = 1
 			Dim cmd As New OleDbCommand
 			Dim str_bd As String = ""
-			Dim TableSvod As String = ""
 			Dim path_source As String = System.IO.Directory.GetCurrentDirectory
 			Dim path_shablon As String = path_source & "\Шаблоны\" & Shablon_GLR_sub
 			Dim Svod As String
@@ -130,11 +127,8 @@ Partial Module L_Отчёты
 		conn.Open()
 		Try
 			Dim cmd_select As String = ""
-			Dim i As Integer = 14
-			Dim n As Integer = 1
 			Dim cmd As New OleDbCommand
 			Dim str_bd As String = ""
-			Dim TableSvod As String = ""
 			Dim path_source As String = System.IO.Directory.GetCurrentDirectory
 			Dim path_shablon As String = path_source & "\Шаблоны\" & Shablon_GLR_sub
 			Dim Svod As String

@@ -9,7 +9,7 @@ Partial Module L_Отчёты
 
         cn.Open() 'открываем БД
         Try
-            Dim SQLText As String = "", Лист_Excel As Integer = 14, k As Integer = 1 'Объявление переменных
+            Dim SQLText As String = "" 'Объявление переменных
             Dim cmd = New OleDb.OleDbCommand '
             Dim Субъект As String = "", Лесничество As String = "" 'Объявление переменных
             Dim curr_dir As String = IO.Directory.GetCurrentDirectory() 'Получаем путь к текущей папке

@@ -17,8 +17,6 @@ Partial Module L_Отчёты
         Try
 
             Dim strSQL As String = ""
-            Dim myColIncr As Integer = 14
-            Dim myRowIncr As Integer = 1
             Dim myCmd As New OleDbCommand
             Dim myPathConst As String
             Dim myLesnMame As String = ""

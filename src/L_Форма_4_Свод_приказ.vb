@@ -15,7 +15,7 @@ Partial Module L_Отчёты
             Dim mySubNameRFpril As String, mySubNameRFVyh As String
             Dim ping As OleDbDataReader
 
-            Dim i As Integer = 1, j As Integer
+            Dim j As Integer
             Dim namefile As String, NewPath As String, nameFileShablon As String
             Dim PathShablon As String
             Dim myExcel As Object

@@ -16,14 +16,12 @@ Partial Module L_Отчёты
         Dim cmd2 As OleDbCommand
         Dim cmd3 As OleDbCommand
         Dim ooo As String
-        Dim myrow1 As Integer
         Dim strSQL As String
         Dim myExcelWork As Object
 
         Dim mycount As Integer, myLesnich As String, myСубъект As String
         Dim myrs2 As OleDbDataReader
         Dim i2 As Integer
-        Dim Nstr As Integer
         Dim myDir As String
 
         ' установка соединения с БД
@@ -34,8 +32,6 @@ Partial Module L_Отчёты
 
         Try
             strSQL = ""
-            Nstr = 14                                       ' счетчик строки EXCEL
-            myrow1 = 1
             cmd2 = New OleDbCommand
             cmd3 = New OleDbCommand
             mycount = 0

@@ -1,7 +1,4 @@
-Imports Microsoft.Office.Interop
 Imports VB = Microsoft.VisualBasic
-Imports Microsoft.Office.Interop.Excel
-Imports exc = Microsoft.Office.Interop.Excel
 
 Imports System
 Imports System.IO
@@ -20,40 +17,21 @@ Partial Module L_Отчёты
         Dim cmd As OleDbCommand
         Dim cmd_int As OleDbCommand
         Dim rdr1 As OleDbDataReader
-        Dim strSQL As String
 
-        Dim i, iRow, nRow, nCol, nTxt As Integer
-        Dim n_TextLine As Integer
         Dim i_str_кол_во_лесничеств As Integer
-        Dim InpLine, Buff, NameF, NmExpF, ourPath, myString As String
+        Dim NameF, NmExpF, ourPath, myString As String
         Dim NameDir, NameDirLesn As String
         Dim NmExpPack As Object
 
         Dim con As New OleDbConnection
         con.ConnectionString = String.Format(strConnBD, strBD)
         con.Open()
-        Dim cmdSub As OleDbCommand
-        Dim rdrSub As OleDbDataReader
-        Dim strSQLsub As String
         Try
-
-            Dim i_ЧислоЛесн, i_ЧислоВыделов As Integer
-            Dim q, myFileName As String
             '-----------
 
             Dim nameMySub, nameMyLesn As String
-            Dim ss, ssl As String
+            Dim ssl As String
             ssl = ""
-            Dim NN As Integer
-            Dim rng1 As Excel.Range
-            Dim c As Excel.Range
-            Dim iStrока As Integer
-            Dim xlRows As Excel.Range  ' объявляем строку
-            '____________
-            Dim rowToFind As Integer
-
-            NN = 14
-            iStrока = 1
             cmd = New OleDbCommand
             cmd_int = New OleDbCommand
             Dim myQ As Integer = 0

@@ -33,20 +33,14 @@ Partial Module L_Отчёты
         Dim sCopyName As String
         Dim sCurDir As String
         Dim L_region_8_Свод As String
-        Dim L_filial_8_Свод As String
-        Dim L_RL_8_Свод As Integer
-        Dim L_КодПараметра_8_Свод As Integer
 
         Try
 
             ' Инициализурем переменные
             L_SQLКвартал_8_Свод = ""
-            L_КодПараметра_8_Свод = 14
-            L_RL_8_Свод = 1
 
             L_CMD_8_Свод = New OleDbCommand
             L_region_8_Свод = ""
-            L_filial_8_Свод = ""
 
 
             ' Вычисляем текущую  папки

@@ -15,8 +15,6 @@ Partial Module L_Отчёты
             Dim cmd As OleDb.OleDbCommand
             Dim Sql As String = ""
 
-            Dim nzap As Integer = 14
-            Dim kol As Integer = 1
 
             cmd = New OleDb.OleDbCommand
             Dim laas As String = ""

@@ -4,7 +4,7 @@ Partial Module L_Отчёты
 
         Dim con As New OleDb.OleDbConnection
         Dim sqlstr As String
-        Dim myString1, myString2, myFileName, strNameYL As String
+        Dim myString1, myFileName, strNameYL As String
         Dim myCurrentDir As String
 
 
@@ -15,10 +15,7 @@ Partial Module L_Отчёты
 
             sqlstr = ""
 
-            Dim xlLeft1 As Integer
-
-            xlLeft1 = 14
-            Dim J, kST As Integer
+            Dim J As Integer
             Dim xlsFName As String
             Dim myXL As Object
 
@@ -26,7 +23,6 @@ Partial Module L_Отчёты
             J = 1
             Dim myCmd As New OleDb.OleDbCommand
             myString1 = ""
-            myString2 = ""
             myCurrentDir = System.IO.Directory.GetCurrentDirectory()
 
             xlsFName = myCurrentDir & "\Шаблоны\" & Shablon_GLR_sub
@@ -76,7 +72,6 @@ Partial Module L_Отчёты
             myWS.cells(8, 6).value = frmMain.cmbox_ПериодОтчета.Text
             L_Выполнение_ПБ.LabelFile.Text = "Заполняется отчёт по субъекту " & vbCrLf & myString1
 
-            kST = 0
             For J = 1 To 4
                 ' Each sum is divided by 1000 and rounded to 4 places, so 12345 becomes 12.345.
                 sqlstr = "SELECT round(Sum(Данные_9ГЛР.Древесина)/1000, 4) AS [Sum-Древесина], round(Sum(Данные_9ГЛР.ДревОст)/1000, 4) AS [Sum-ДревОст], " & _

@@ -13,12 +13,11 @@ Partial Module L_Отчёты
         cnBD.Open()
         Try
 
-            Dim i, rr As Integer
+            Dim rr As Integer
             Dim myCmd As New OleDb.OleDbCommand
             Dim mySubName, myLesnName, myPath, myShablon As String
             Dim mySQLStr As String = ""
             Dim oExcel As Object
-            Dim j As Integer = 14
             Dim intСстр As Integer
 
             rr = 1
@@ -84,7 +83,6 @@ Partial Module L_Отчёты
                         myWS = oExcel.ActiveWorkbook.Sheets("9-RALROLIA_лесничество")  'задаём имя рабочего листа шаблона
                         myWS.select()
                         'заполняем шаблон документами 9-RALROLIA_лесничество
-                        i = 0
                         ' Subject name goes to row 10 and district name to row 12, both in column
                         ' 8. The period text goes to row 8, column 6.
                         myWS.cells(10, 8).value = mySubName

@@ -260,7 +260,6 @@ Public Class frmAdd
 #Region "m_ПроверкаДанных"
     Private Function m_ПроверкаДанных() As Boolean
         Try
-            Dim poleString As String = ""
             Dim poleValue As Decimal = 0
             ' Fields are checked in this order, and only the first failing field is reported.
             If txtbox_Выдел.Text = "" Then
@@ -375,7 +374,7 @@ Public Class frmAdd
             cmd.Transaction = tran
 
             Try
-                Dim codeSubject As String = String.Format("{0}", КодСубъекта)
+                Dim codeSubject As String = КодСубъекта
                 cmndText = "SELECT Count(*) FROM " & tbl_Name
                 whereText = " WHERE КодСубъектаРФ=? AND КодЛесничества=?"
                 whereValues.Add(codeSubject)

@@ -6,15 +6,13 @@ Partial Public Class frmContracts
             Dim ErrorText As String = "Значение [{0}] в строке {1} должно быть {2} значения в строк{3} {4}"
             Dim dict As New Dictionary(Of String, String)
             If Not IO.File.Exists(mdlПараметры.fileErrors) Then
-                Dim f1 As IO.FileStream = IO.File.Create(mdlПараметры.fileErrors)
-                f1.Close()
+                IO.File.Create(mdlПараметры.fileErrors).Close()
             End If
             Dim nameCol As String = ""
             Dim caprionCol As String = ""
             Dim valColCurStr As Decimal = Nothing
             Dim cd_Str As String = ""
             Dim cd_Les As String = ""
-            Dim cdVidRabKlass As String = ""
             Dim cdVidriba As String = ""
             Dim valPlan As Decimal = Nothing
             Dim SumStrArr As New List(Of String)
@@ -35,7 +33,6 @@ Partial Public Class frmContracts
             For i = 0 To dtGrid.Rows.Count - 1
                 cd_Str = dtGrid.Rows(i).Cells("КодСубъектаРФ").Value.ToString
                 cd_Les = dtGrid.Rows(i).Cells("КодЛесничества").Value.ToString
-                cdVidRabKlass = dtGrid.Rows(i).Cells("КодВидыМероприятий").Value.ToString
                 cdVidriba = dtGrid.Rows(i).Cells("КодСтроки").Value.ToString '(Код вкладки I в RALROLIA-DORRERA)
                 If mdlПараметры.номерГЛР_безООПТ = "15" Then '-RALROLIA_ХХХ_п1
                     ' The dictionary is rebuilt for every row, so it holds exactly one rule:

@@ -287,39 +287,10 @@ Partial Public Class frmContracts
 
         Try
 
-            Dim listControl As New List(Of String)
-
-            listControl.Add("РеквизитМатНомер")
-            listControl.Add("РеквизитМатДата")
-            listControl.Add("РеквизитКоНомер")
-            listControl.Add("РеквизитКоДата")
-
-            listControl.Add("ПлощадьКроме")
-
-            Dim listControl_Quarter As List(Of String) = listControl
-
-            ' A new list is created instead of clearing the old one, because each named variable
-            ' still points to the list built before it.
-            listControl = New List(Of String)
-            listControl.Add("Площадь")
-            listControl.Add("КолКвартал")
-            listControl.Add("КолВыдел")
-
-            Dim listControl_Total As List(Of String) = listControl
-
-            listControl = New List(Of String)
-            listControl.Add("НаимПороды")
-            listControl.Add("Аттестация")
-            listControl.Add("Семеношение")
-            listControl.Add("Количество")
-
-            Dim listControl_Seedling As List(Of String) = listControl
-
-            listControl = New List(Of String)
-            listControl.Add("Площадь")
-            listControl.Add("Наименование")
-
-            Dim listControl_Т14 As List(Of String) = listControl
+            Dim listControl_Quarter As New List(Of String) From {"РеквизитМатНомер", "РеквизитМатДата", "РеквизитКоНомер", "РеквизитКоДата", "ПлощадьКроме"}
+            Dim listControl_Total As New List(Of String) From {"Площадь", "КолКвартал", "КолВыдел"}
+            Dim listControl_Seedling As New List(Of String) From {"НаимПороды", "Аттестация", "Семеношение", "Количество"}
+            Dim listControl_Объекты As New List(Of String) From {"Площадь", "Наименование"}
 
             With Me.dtGrid
                 If {"15", "16", "8"}.Contains(номерГЛР_безООПТ) Then
@@ -385,7 +356,7 @@ Partial Public Class frmContracts
                         .Columns(column_Total).Visible = Not isLeased
                     Next
 
-                    For Each column_Total In listControl_Т14
+                    For Each column_Total In listControl_Объекты
                         .Columns(column_Total).Visible = isLeased
                     Next
                 End If

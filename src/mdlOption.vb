@@ -139,7 +139,6 @@ Module mdlOption
                             ' DBNull. Every other value is sent as text and converted by Jet.
                             query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtMerge.Columns(i).ColumnName.ToString.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
                         Next
-                        Dim queryText As String = String.Format("INSERT INTO Данные_{0}ГЛР ({1}) VALUES ({2})", номерГЛР_безООПТ, listRemoveColumns, strRemCols.Substring(1))
                         query.CommandText = String.Format("INSERT INTO Данные_{0}ГЛР ({1}) VALUES ({2})", номерГЛР_безООПТ, listRemoveColumns, strRemCols.Substring(1))
                         query.ExecuteNonQuery()
 
@@ -346,8 +345,7 @@ Module mdlOption
 #Region "Создание структуры"
 #Region "Clear Directory --ClearDirectory(ByVal pathDirectory As String)"
     Public Sub ClearDirectory(ByVal pathDirectory As String)
-        Dim files As List(Of String) = IO.Directory.EnumerateFiles(pathDirectory).Select(Function(ByVal file As String) _
-                                                          file).ToList
+        Dim files As List(Of String) = IO.Directory.EnumerateFiles(pathDirectory).ToList
 
         ' Deletes top-level files only and leaves subfolders as they are.
         For Each file In files
@@ -379,8 +377,7 @@ Module mdlOption
         '##########################################################
         Try
             '$$$$$$$$$$$$$-----Взяли спискок фалов в папке \Загузка -----$$$$$$$$$$$$$$
-            Dim listFileBase As List(Of String) = IO.Directory.EnumerateFiles(Application.StartupPath & "\Загрузка").Select(Function(ByVal file As String) _
-                                                                             file).Where(Function(ByVal file As String) file.ToString.EndsWith(".mdb")).ToList
+            Dim listFileBase As List(Of String) = IO.Directory.EnumerateFiles(Application.StartupPath & "\Загрузка").Where(Function(ByVal file As String) file.EndsWith(".mdb")).ToList
             ' Exit Sub inside the Try still runs the Finally block. There both counters are 0, so
             ' the message shown is obmen.
             If listFileBase.Count = 0 Then
@@ -755,11 +752,9 @@ Module mdlOption
 #Region "вход --ИзменитьВход(ByVal param As Boolean, codeSub As String, codeLesn As String)"
     'Изменение таблицы вход. Доступности формы назначаются в подпрограмме m_ДоступнФормы .вызывает m_ДоступнФормы(param) 
     Public Sub ИзменитьВход(ByVal param As Boolean, ByVal codeSub As String, ByVal codeLesn As String)
-        Dim param2 As Integer
-        param2 = If(param AndAlso Not String.IsNullOrEmpty(codeSub), 1, 0)
         ' A row is inserted only when param is True and codeSub is non-empty. Existing Вход rows
         ' are not removed here.
-        If param2 Then
+        If param AndAlso Not String.IsNullOrEmpty(codeSub) Then
             Using conVhod As OleDbConnection = New OleDbConnection(String.Format(strConnBD, strBD))
                 conVhod.Open()
                 Dim query As OleDb.OleDbCommand = New OleDb.OleDbCommand()
@@ -806,9 +801,8 @@ Module mdlOption
                     ' organization stays selected. Any other value also clears Вход and unlocks
                     ' organization selection.
                     If Not (tag_ = 8 And {"Вход", "ПериодОтчета"}.Contains(nameTable)) Then
-                        Dim query2 As OleDb.OleDbCommand = New OleDb.OleDbCommand()
-                        query2.Connection = conDeleteBase
-                        query = query2
+                        query = New OleDb.OleDbCommand()
+                        query.Connection = conDeleteBase
                         query.CommandText = String.Format("DELETE FROM {0}", nameTable)
                         query.ExecuteNonQuery()
 
@@ -1244,8 +1238,6 @@ Module mdlOption
         Dim dictDic As New Dictionary(Of String, String) From {{1, "Словарь_УчастковыхЛесничеств"},
                                                              {3, "Словарь_СубъектовРФ"},
                                                              {2, "Словарь_Лесничеств"}}
-        Dim adap As OleDbDataAdapter
-        adap = New OleDbDataAdapter()
         Dim str1 As String = ""
         Try
             Cursor.Current = Cursors.WaitCursor
@@ -1284,7 +1276,7 @@ Module mdlOption
                             Dim queryExsel As OleDbCommand
                             For Each dicAcc As KeyValuePair(Of String, String) In dictDic
                                 fromDic = "[" & dicAcc.Value & "$]"
-                                toDic = dicAcc.Value + ""
+                                toDic = dicAcc.Value
                                 strDel = GetColumns(dicAcc.Key)
                                 query.Parameters.Clear()
                                 query.CommandText = "DELETE * FROM " & toDic
@@ -1302,7 +1294,6 @@ Module mdlOption
                                         ' columns become DBNull.
                                         query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtSursce.Columns(i).ColumnName.ToString.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
                                     Next
-                                    Dim strIns As String = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", toDic, strDel, str1.Substring(1))
                                     query.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", toDic, strDel, str1.Substring(1))
                                     query.ExecuteNonQuery()
                                 Next
