@@ -18,7 +18,7 @@ Partial Module L_Отчёты
 
             Dim myName As String = ""
             Dim sFileName As String = ""
-            Dim pech_Les As String
+            Dim nameFolder As String
             Dim myStr2 As String = "" ' строка запроса
 
             Dim appXLS As Object
@@ -289,9 +289,9 @@ Partial Module L_Отчёты
                 myWB.sheets(1).select
 
                 ' The folder name parts are not zero-padded, so month 3 gives "_3_".
-                pech_Les = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
+                nameFolder = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 
-                sFileName = Directory.GetCurrentDirectory & "\Выходные_документы\" & pech_Les & "\14_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
+                sFileName = Directory.GetCurrentDirectory & "\Выходные_документы\" & nameFolder & "\14_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
 
                 ' If the path is too long the report is not saved, yet the workbook is still
                 ' closed below, so nothing is produced.

@@ -11,11 +11,11 @@ Partial Module L_Отчёты
 		Try
 			Dim cmd_select As String = ""
 			Dim cmd As New OleDbCommand
-			Dim str_bd As String = ""
+			Dim nameSub As String = ""
 			Dim path_source As String = System.IO.Directory.GetCurrentDirectory
 			Dim path_shablon As String = path_source & "\Шаблоны\" & Shablon_GLR_sub
 			Dim Svod As String
-			Dim By As String
+			Dim nameFolder As String
 		'Проверка наличия шаблона
 			If Dir(path_shablon) = "" Then
 				MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_sub)
@@ -47,15 +47,15 @@ Partial Module L_Отчёты
 			' Only the first matching row is used. With no match the region name stays empty, and
 			' the report is still filled.
 			Do While rdr.Read()
-				str_bd = rdr.Item(0)
+				nameSub = rdr.Item(0)
 				Exit Do
 			Loop
 			rdr.Close()
 			L_Выполнение_ПБ.Show()
 			myWS.select
-			myWS.cells(9, 4).value = str_bd
+			myWS.cells(9, 4).value = nameSub
 			myWS.cells(7, 2).value = frmMain.cmbox_ПериодОтчета.Text
-			L_Выполнение_ПБ.LabelFile.Text = "Заполняется отчёт по субъекту " & vbCrLf & str_bd
+			L_Выполнение_ПБ.LabelFile.Text = "Заполняется отчёт по субъекту " & vbCrLf & nameSub
 
 		'Выгрузка свода в RALROLIA-16 по субъекту по видам мероприятий и всего
 			cmd_select = "SELECT Запрос2.[Sum-ОбъёмУстан], Запрос2.[Sum-ОбъёмВыполнение] " & _
@@ -82,10 +82,10 @@ Partial Module L_Отчёты
 
 		'Сохранение отчета с текущей датой
 			'Объявляется переменная, которая будет содержать дату
-			By = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
+			nameFolder = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 			' The date folder uses unpadded month and day numbers. The same region and period
 			' saved again on the same day replaces the earlier file.
-			Svod = Directory.GetCurrentDirectory & "\Выходные_документы\" & By & "\16_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
+			Svod = Directory.GetCurrentDirectory & "\Выходные_документы\" & nameFolder & "\16_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
 			' Over 255 characters the report is only announced, not saved. The workbook below is
 			' still closed without saving.
 			If Len(Svod) > 255 Then
@@ -128,11 +128,11 @@ Partial Module L_Отчёты
 		Try
 			Dim cmd_select As String = ""
 			Dim cmd As New OleDbCommand
-			Dim str_bd As String = ""
+			Dim nameSub As String = ""
 			Dim path_source As String = System.IO.Directory.GetCurrentDirectory
 			Dim path_shablon As String = path_source & "\Шаблоны\" & Shablon_GLR_sub
 			Dim Svod As String
-			Dim By As String
+			Dim nameFolder As String
 		'Проверка наличия шаблона
 			If Dir(path_shablon) = "" Then
 				MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_sub)
@@ -160,15 +160,15 @@ Partial Module L_Отчёты
 			cmd.Parameters.AddWithValue("@КодСубъектаРФ", mySub)
 			rdr = cmd.ExecuteReader()
 			Do While rdr.Read()
-				str_bd = rdr.Item(0)
+				nameSub = rdr.Item(0)
 				Exit Do
 			Loop
 			rdr.Close()
 			L_Выполнение_ПБ.Show()
 			myWS.select
-			myWS.cells(9, 3).value = str_bd
+			myWS.cells(9, 3).value = nameSub
 			myWS.cells(7, 2).value = frmMain.cmbox_ПериодОтчета.Text
-			L_Выполнение_ПБ.LabelFile.Text = "Заполняется отчёт по субъекту " & vbCrLf & str_bd
+			L_Выполнение_ПБ.LabelFile.Text = "Заполняется отчёт по субъекту " & vbCrLf & nameSub
 
 		'Выгрузка свода в RALROLIA-15 по субъекту по видам мероприятий и всего
 			cmd_select = "SELECT round(Sum(Данные_15ГЛР_1.ОбъёмУстан)/1000, 4) AS [Sum-ОбъёмУстан], " & _
@@ -185,8 +185,8 @@ Partial Module L_Отчёты
 
 		'Сохранение отчета с текущей датой
 			'Объявляется переменная, которая будет содержать дату
-			By = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
-			Svod = Directory.GetCurrentDirectory & "\Выходные_документы\" & By & "\15_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
+			nameFolder = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
+			Svod = Directory.GetCurrentDirectory & "\Выходные_документы\" & nameFolder & "\15_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
 			If Len(Svod) > 255 Then
 				MsgBox("Очень длинный путь установки программы!!! Отчёт на может быть сохранён!!!")
 			Else

@@ -19,8 +19,8 @@ Partial Module L_Отчёты
             Dim strSQL As String = ""
             Dim myCmd As New OleDbCommand
             Dim myPathConst As String
-            Dim myLesnMame As String = ""
-            Dim mySubMame As String = ""
+            Dim myLesnName As String = ""
+            Dim mySubName As String = ""
             Dim myPathcon As String
 
             Dim XL
@@ -57,7 +57,7 @@ Partial Module L_Отчёты
                 While rdr.Read()
                     ' Only the first row is used; if the subject code is not found, the name stays
                     ' empty and the cell is left blank.
-                    mySubMame = rdr(0)
+                    mySubName = rdr(0)
                     Exit While
                 End While
                 rdr.Close()
@@ -90,7 +90,7 @@ Partial Module L_Отчёты
                     myWS = XL.ActiveWorkbook.Sheets("16-RALROLIA_лесничество")
                     myWS.select()
 
-                    myWS.cells(9, 4).value = mySubMame
+                    myWS.cells(9, 4).value = mySubName
 
                     myWS.cells(11, 4).value = rdr.Item(1)
                     myWS.cells(7, 2).value = frmMain.cmbox_ПериодОтчета.Text
@@ -157,17 +157,17 @@ Partial Module L_Отчёты
                 '================  читаем из базы данные по лесничеству
                 ' читнать из базы можно только последовательно
                 While rdr.Read()
-                    mySubMame = rdr(0)
-                    myLesnMame = rdr(1)
+                    mySubName = rdr(0)
+                    myLesnName = rdr(1)
                     Exit While
                 End While
                 L_Выполнение_ПБ.Show()
                 rdr.Close()
-                myWS.cells(9, 4).value = mySubMame
+                myWS.cells(9, 4).value = mySubName
 
-                myWS.cells(11, 4).value = myLesnMame
+                myWS.cells(11, 4).value = myLesnName
                 myWS.cells(7, 2).value = frmMain.cmbox_ПериодОтчета.Text
-                L_Выполнение_ПБ.LabelFile.Text = "Заполняется отчёт по  " & vbNewLine & myLesnMame
+                L_Выполнение_ПБ.LabelFile.Text = "Заполняется отчёт по  " & vbNewLine & myLesnName
 
                 strSQL = "SELECT ПериодОтчета.ДатаОтчета FROM ПериодОтчета;"
                 myCmd = New OleDbCommand(strSQL, conn)
@@ -175,9 +175,9 @@ Partial Module L_Отчёты
                 rdr.Close()
                 myWS = XL.ActiveWorkbook.Sheets("16-RALROLIA_лесничество")
                 myWS.select()
-                myWS.cells(9, 3).value = mySubMame
+                myWS.cells(9, 3).value = mySubName
                 myWS.cells(7, 2).value = frmMain.cmbox_ПериодОтчета.Text
-                myWS.cells(11, 3).value = myLesnMame
+                myWS.cells(11, 3).value = myLesnName
                 ' Same query as the one for all forestries; the two copies must be changed
                 ' together.
                 strSQL = "SELECT Запрос2.[Sum-ОбъёмУстан], Запрос2.[Sum-ОбъёмВыполнение] " & _

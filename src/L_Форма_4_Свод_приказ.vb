@@ -13,7 +13,7 @@ Partial Module L_Отчёты
             Dim cmd As OleDbCommand = New OleDbCommand
             Dim k As Integer = 14
             Dim mySubNameRFpril As String, mySubNameRFVyh As String
-            Dim ping As OleDbDataReader
+            Dim rdr2 As OleDbDataReader
 
             Dim j As Integer
             Dim namefile As String, NewPath As String, nameFileShablon As String
@@ -106,13 +106,13 @@ Partial Module L_Отчёты
                 ' CFRXLOut wrote.
                 Call CFRXLOut(myWS, mySQL, k, 1)
                 cmd = New OleDbCommand(mySQL, cn)
-                ping = cmd.ExecuteReader
+                rdr2 = cmd.ExecuteReader
                 i2 = 0
 
-                While ping.Read
+                While rdr2.Read
                     i2 += 1
                 End While
-                ping.Close()
+                rdr2.Close()
                 k = k + i2
 
             End While

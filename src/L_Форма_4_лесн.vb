@@ -15,7 +15,7 @@ Partial Module L_Отчёты
         Dim CnBD As New OleDbConnection
         Dim cmd2 As OleDbCommand
         Dim cmd3 As OleDbCommand
-        Dim ooo As String
+        Dim myShablon As String
         Dim strSQL As String
         Dim myExcelWork As Object
 
@@ -38,9 +38,9 @@ Partial Module L_Отчёты
             myСубъект = ""
             myLesnich = ""
             myDir = System.IO.Directory.GetCurrentDirectory()
-            ooo = myDir + "\Шаблоны\" + Shablon_GLR_lesn
+            myShablon = myDir + "\Шаблоны\" + Shablon_GLR_lesn
 
-            If Dir(ooo) = "" Then MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn) : CnBD.Close() : Exit Sub
+            If Dir(myShablon) = "" Then MsgBox("В текущей директории не найден файл шаблона " & Shablon_GLR_lesn) : CnBD.Close() : Exit Sub
             L_СозданиеПапки()                               ' проверка наличия папок куда сохраняются данные
 
             ' This check runs after the output folders are created, so a rejected call can still
@@ -89,7 +89,7 @@ Partial Module L_Отчёты
                 Do While rdr.Read()
                     ' The template is reopened for each district, so rows inserted for the
                     ' previous district never carry over.
-                    myWB = myExcelWork.Workbooks.Open(filename:=ooo)
+                    myWB = myExcelWork.Workbooks.Open(filename:=myShablon)
 
                     L_Выполнение_ПБ.LabelFile.Text = "Заполняется отчёт по лесничеству " & vbCrLf & rdr(1)
                     ' The template must contain a sheet with exactly this name, or this line
@@ -182,7 +182,7 @@ Partial Module L_Отчёты
 
                 L_Выполнение_ПБ.Close()
             Else                    ' выполнение отчёта по конкретному лесничеству
-                myWB = myExcelWork.Workbooks.Open(filename:=ooo)
+                myWB = myExcelWork.Workbooks.Open(filename:=myShablon)
 
                 myWS = myExcelWork.ActiveWorkbook.Sheets("4-RALROLIA_лесничество")
                 myWS.select()                                           ' выбор активного листа

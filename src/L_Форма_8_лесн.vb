@@ -17,10 +17,10 @@ Partial Module L_Отчёты
 
 
             cmd = New OleDb.OleDbCommand
-            Dim laas As String = ""
+            Dim nameSub As String = ""
             Dim lesn As String = ""
-            Dim tek As String = System.IO.Directory.GetCurrentDirectory
-            Dim pathRazmetka As String = tek & "\Шаблоны\" & Shablon_GLR_lesn
+            Dim myDir As String = System.IO.Directory.GetCurrentDirectory
+            Dim pathRazmetka As String = myDir & "\Шаблоны\" & Shablon_GLR_lesn
 
             ' Dir returns an empty string when the template file is not there, so nothing is
             ' generated without the template.
@@ -53,10 +53,10 @@ Partial Module L_Отчёты
                     cmd = New OleDb.OleDbCommand(Sql, cnAdo)
                     cmd.Parameters.AddWithValue("?", mySub)
                     rdr = cmd.ExecuteReader
-                    ' Only the first matching row is used. If the subject code is unknown, laas
+                    ' Only the first matching row is used. If the subject code is unknown, nameSub
                     ' stays empty and the header cell is written blank.
                     While rdr.Read
-                        laas = rdr(0)
+                        nameSub = rdr(0)
                         Exit While
                     End While
                     rdr.Close()
@@ -96,7 +96,7 @@ Partial Module L_Отчёты
                         ' cells(row, column) is 1-based. (10, 12) is L10 for the subject name,
                         ' (12, 12) is L12 for the forestry name, and (8, 7) is G8 for the period
                         ' text.
-                        myWS.cells(10, 12).value = laas
+                        myWS.cells(10, 12).value = nameSub
 
                         myWS.cells(12, 12).value = rdr(1)
 
@@ -120,7 +120,7 @@ Partial Module L_Отчёты
                         ' stay in step.
                         Dim dt As String = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 
-                        Dim path As Object = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & dt & "\8_RALROLIA_" & mySub & "_" & rdr(0) & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
+                        Dim path As String = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & dt & "\8_RALROLIA_" & mySub & "_" & rdr(0) & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
                         ' When the full path exceeds 255 characters, only the save is skipped. The
                         ' workbook is still closed and the loop moves on to the next forestry.
                         If Len(path) > 255 Then
@@ -156,10 +156,10 @@ Partial Module L_Отчёты
                     cmd.Parameters.AddWithValue("?", myLesn)
                     rdr = cmd.ExecuteReader()
                     ' Only the first row is used. If the subject and forestry pair has no match,
-                    ' laas and lesn stay empty.
+                    ' nameSub and lesn stay empty.
                     While rdr.Read
 
-                        laas = rdr(0)            'субъект РФ
+                        nameSub = rdr(0)            'субъект РФ
                         lesn = rdr(1)            'лесмичество
                         Exit While
                     End While
@@ -179,7 +179,7 @@ Partial Module L_Отчёты
                     myWS = oExcel.ActiveWorkbook.Sheets("8-RALROLIA_лесничество")
                     myWS.select()
 
-                    myWS.cells(10, 12).value = laas
+                    myWS.cells(10, 12).value = nameSub
 
                     myWS.cells(12, 12).value = lesn
 
@@ -217,7 +217,7 @@ Partial Module L_Отчёты
                 oExcel.Quit()
                 oExcel = Nothing
 
-                L_Program.KillKillEXCEL()
+                L_program.KillKillEXCEL()
 
                 cnAdo.Close()
 
@@ -231,7 +231,7 @@ Partial Module L_Отчёты
             cnAdo.Close()
             L_Выполнение_ПБ.Close()
             MsgBox(ex.Message)
-            L_Program.KillKillEXCEL()
+            L_program.KillKillEXCEL()
         End Try
     End Sub
 

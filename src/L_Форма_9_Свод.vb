@@ -4,7 +4,7 @@ Partial Module L_Отчёты
 
         Dim con As New OleDb.OleDbConnection
         Dim sqlstr As String
-        Dim myString1, myFileName, strNameYL As String
+        Dim myString1, myFileName, nameFolder As String
         Dim myCurrentDir As String
 
 
@@ -114,10 +114,10 @@ Partial Module L_Отчёты
 
             ' Month and day are not zero-padded, so month 3, day 7 gives a folder name ending
             ' "_3_7".
-            strNameYL = CStr(Year(Now)) & "_" & CStr(Month(Now)) & "_" & CStr(Microsoft.VisualBasic.DateAndTime.Day(Now))
+            nameFolder = CStr(Year(Now)) & "_" & CStr(Month(Now)) & "_" & CStr(Microsoft.VisualBasic.DateAndTime.Day(Now))
 
             ' The period text from the form goes into both the header cell and the file name.
-            myFileName = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & strNameYL & "\9_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
+            myFileName = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & nameFolder & "\9_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
             ' When the path is too long, the workbook is still closed below without saving, so the
             ' filled report is lost.
             If Len(myFileName) > 255 Then

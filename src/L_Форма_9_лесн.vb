@@ -144,10 +144,10 @@ Partial Module L_Отчёты
 
                         ' Month and day are not zero-padded, so a single-digit month gives a
                         ' single digit in the folder name.
-                        Dim tadt As String = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
+                        Dim nameFolder As String = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
                         ' The name is 9_RALROLIA_<subject>_<district>_<period>.xls inside the folder
                         ' for the day. A second run on the same day targets the same file.
-                        Dim myFilePath As Object = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & tadt & "\9_RALROLIA_" & mySub & "_" & rdr(0) & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
+                        Dim myFilePath As String = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & nameFolder & "\9_RALROLIA_" & mySub & "_" & rdr(0) & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
                         ' A path that is too long is reported, and the loop goes on to the next
                         ' district. The workbook is then closed unsaved.
                         If Len(myFilePath) > 255 Then
@@ -250,12 +250,12 @@ Partial Module L_Отчёты
                     ' rows 18 to 21.
                     L_program.CFRXLOut(myWS, mySQLStr, 17, 2)
 
-                    Dim tadt As String = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
+                    Dim nameFolder As String = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
                     ' The file name follows the same pattern as the loop branch, so both modes
                     ' write to the same dated folder.
-                    Dim SavePna As String = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & tadt & "\9_RALROLIA_" & mySub & "_" & myLesn & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
-                    If Dir(SavePna) <> "" Then Kill(SavePna)
-                    myWB.SaveAs(Filename:=SavePna)
+                    Dim myFilePath As String = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & nameFolder & "\9_RALROLIA_" & mySub & "_" & myLesn & "_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"
+                    If Dir(myFilePath) <> "" Then Kill(myFilePath)
+                    myWB.SaveAs(Filename:=myFilePath)
                     myWB.close()
                     myWS = Nothing
                     myWB = Nothing
@@ -266,7 +266,7 @@ Partial Module L_Отчёты
             oExcel = Nothing
             L_program.KillKillEXCEL()
             cnBD.Close()
-            ' The folder name is rebuilt from the current date in the same form as tadt.
+            ' The folder name is rebuilt from the current date in the same form as nameFolder.
             MsgBox("Файлы сохранены в папку " & System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now))
             Exit Sub
         Catch ex As System.Exception
