@@ -46,7 +46,7 @@ Partial Class frmAdd
         Me.txtbox_Площадь = New System.Windows.Forms.TextBox()
         Me.Panel5 = New System.Windows.Forms.Panel()
         Me.txtbox_Количество = New System.Windows.Forms.TextBox()
-        Me.lbl_2_Сенокошение = New System.Windows.Forms.Label()
+        Me.lbl_2_Семеношение = New System.Windows.Forms.Label()
         Me.Panel_Obj = New System.Windows.Forms.Panel()
         Me.lbl_1_Объект = New System.Windows.Forms.Label()
         Me.Panel2 = New System.Windows.Forms.Panel()
@@ -54,7 +54,7 @@ Partial Class frmAdd
         Me.Panel7 = New System.Windows.Forms.Panel()
         Me.Panel6 = New System.Windows.Forms.Panel()
         Me.Panel8 = New System.Windows.Forms.Panel()
-        Me.cmbox_Сенокошение = New System.Windows.Forms.ComboBox()
+        Me.cmbox_Семеношение = New System.Windows.Forms.ComboBox()
         Me.btn_Exit = New System.Windows.Forms.Button()
         Me.btn_Save = New System.Windows.Forms.Button()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
@@ -97,7 +97,7 @@ Partial Class frmAdd
         Me.Tbl_Panel_Main.Controls.Add(Me.Panel3, 1, 10)
         Me.Tbl_Panel_Main.Controls.Add(Me.Panel4, 1, 9)
         Me.Tbl_Panel_Main.Controls.Add(Me.Panel5, 1, 13)
-        Me.Tbl_Panel_Main.Controls.Add(Me.lbl_2_Сенокошение, 0, 12)
+        Me.Tbl_Panel_Main.Controls.Add(Me.lbl_2_Семеношение, 0, 12)
         Me.Tbl_Panel_Main.Controls.Add(Me.Panel_Obj, 0, 2)
         Me.Tbl_Panel_Main.Controls.Add(Me.Panel2, 1, 2)
         Me.Tbl_Panel_Main.Controls.Add(Me.Panel7, 1, 1)
@@ -384,18 +384,18 @@ Partial Class frmAdd
         Me.txtbox_Количество.TabStop = False
         Me.txtbox_Количество.Tag = "2"
         '
-        'lbl_2_Сенокошение
+        'lbl_2_Семеношение
         '
-        Me.lbl_2_Сенокошение.AutoSize = True
-        Me.lbl_2_Сенокошение.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lbl_2_Сенокошение.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Bold)
-        Me.lbl_2_Сенокошение.ForeColor = System.Drawing.Color.DarkSlateBlue
-        Me.lbl_2_Сенокошение.Location = New System.Drawing.Point(3, 384)
-        Me.lbl_2_Сенокошение.Name = "lbl_2_Сенокошение"
-        Me.lbl_2_Сенокошение.Size = New System.Drawing.Size(172, 32)
-        Me.lbl_2_Сенокошение.TabIndex = 3
-        Me.lbl_2_Сенокошение.Text = "Вступление в стадию семеношения"
-        Me.lbl_2_Сенокошение.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.lbl_2_Семеношение.AutoSize = True
+        Me.lbl_2_Семеношение.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lbl_2_Семеношение.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.lbl_2_Семеношение.ForeColor = System.Drawing.Color.DarkSlateBlue
+        Me.lbl_2_Семеношение.Location = New System.Drawing.Point(3, 384)
+        Me.lbl_2_Семеношение.Name = "lbl_2_Семеношение"
+        Me.lbl_2_Семеношение.Size = New System.Drawing.Size(172, 32)
+        Me.lbl_2_Семеношение.TabIndex = 3
+        Me.lbl_2_Семеношение.Text = "Вступление в стадию семеношения"
+        Me.lbl_2_Семеношение.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'Panel_Obj
         '
@@ -462,7 +462,7 @@ Partial Class frmAdd
         'Panel8
         '
         Me.Panel8.BackColor = System.Drawing.SystemColors.Control
-        Me.Panel8.Controls.Add(Me.cmbox_Сенокошение)
+        Me.Panel8.Controls.Add(Me.cmbox_Семеношение)
         Me.Panel8.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Panel8.Location = New System.Drawing.Point(178, 384)
         Me.Panel8.Margin = New System.Windows.Forms.Padding(0)
@@ -470,19 +470,19 @@ Partial Class frmAdd
         Me.Panel8.Size = New System.Drawing.Size(485, 32)
         Me.Panel8.TabIndex = 5
         '
-        'cmbox_Сенокошение
+        'cmbox_Семеношение
         '
-        Me.cmbox_Сенокошение.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.cmbox_Сенокошение.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbox_Сенокошение.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
-        Me.cmbox_Сенокошение.FormattingEnabled = True
-        Me.cmbox_Сенокошение.Items.AddRange(New Object() {"нет", "да"})
-        Me.cmbox_Сенокошение.Location = New System.Drawing.Point(3, 6)
-        Me.cmbox_Сенокошение.Name = "cmbox_Сенокошение"
-        Me.cmbox_Сенокошение.Size = New System.Drawing.Size(94, 22)
-        Me.cmbox_Сенокошение.TabIndex = 1
-        Me.cmbox_Сенокошение.TabStop = False
-        Me.cmbox_Сенокошение.Tag = "2"
+        Me.cmbox_Семеношение.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.cmbox_Семеношение.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbox_Семеношение.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
+        Me.cmbox_Семеношение.FormattingEnabled = True
+        Me.cmbox_Семеношение.Items.AddRange(New Object() {"нет", "да"})
+        Me.cmbox_Семеношение.Location = New System.Drawing.Point(3, 6)
+        Me.cmbox_Семеношение.Name = "cmbox_Семеношение"
+        Me.cmbox_Семеношение.Size = New System.Drawing.Size(94, 22)
+        Me.cmbox_Семеношение.TabIndex = 1
+        Me.cmbox_Семеношение.TabStop = False
+        Me.cmbox_Семеношение.Tag = "2"
         '
         'btn_Exit
         '
@@ -606,9 +606,9 @@ Partial Class frmAdd
     Friend WithEvents lbl_2_Порода As System.Windows.Forms.Label
     Friend WithEvents cmbox_Порода As System.Windows.Forms.ComboBox
     Friend WithEvents lbl_2_Аттестация As System.Windows.Forms.Label
-    Friend WithEvents lbl_2_Сенокошение As System.Windows.Forms.Label
+    Friend WithEvents lbl_2_Семеношение As System.Windows.Forms.Label
     Friend WithEvents cmbox_Аттестация As System.Windows.Forms.ComboBox
-    Friend WithEvents cmbox_Сенокошение As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbox_Семеношение As System.Windows.Forms.ComboBox
     Friend WithEvents lbl_2_КолВо As System.Windows.Forms.Label
     Friend WithEvents txtbox_Количество As System.Windows.Forms.TextBox
     Friend WithEvents Panel_Obj As System.Windows.Forms.Panel

@@ -128,7 +128,7 @@ Public Class frmAdd
                 ctrls = New List(Of ComboBox)
                 ctrls.Add(cmbox_Порода)
                 ctrls.Add(cmbox_Аттестация)
-                ctrls.Add(cmbox_Сенокошение)
+                ctrls.Add(cmbox_Семеношение)
             Else                                                        'таблица Плюсовые деревья естественного происхождения
                 index = New List(Of Integer)
                 index.Add(2)
@@ -154,7 +154,7 @@ Public Class frmAdd
                 ' Defaults to "нет" so the save code always finds a selection. In edit mode
                 ' m_ЗаполПоля later replaces it.
                 cmbox_Аттестация.SelectedIndex = 0
-                cmbox_Сенокошение.SelectedIndex = 0
+                cmbox_Семеношение.SelectedIndex = 0
             End If
 
             Return True
@@ -248,7 +248,7 @@ Public Class frmAdd
             ElseIf modeF = "2" Then
                 Me.cmbox_Порода.SelectedIndex = Me.cmbox_Порода.FindStringExact(Me.refMain_.dtGrid.SelectedRows(0).Cells(11).Value.ToString)
                 Me.cmbox_Аттестация.SelectedIndex = Me.cmbox_Аттестация.FindStringExact(Me.refMain_.dtGrid.SelectedRows(0).Cells(12).Value.ToString)
-                Me.cmbox_Сенокошение.SelectedIndex = Me.cmbox_Сенокошение.FindStringExact(Me.refMain_.dtGrid.SelectedRows(0).Cells(13).Value.ToString)
+                Me.cmbox_Семеношение.SelectedIndex = Me.cmbox_Семеношение.FindStringExact(Me.refMain_.dtGrid.SelectedRows(0).Cells(13).Value.ToString)
                 Me.txtbox_Количество.Text = Me.refMain_.dtGrid.SelectedRows(0).Cells(14).Value.ToString
             End If
         Catch ex As Exception
@@ -340,11 +340,11 @@ Public Class frmAdd
         Dim whereValues As New List(Of String)
         Dim insertValues As New List(Of String)
 
-        Dim rowNotUnicName As Integer 'Для проверки наличия такой строки при проверке Уникальности
+        Dim rowNotUniqueName As Integer 'Для проверки наличия такой строки при проверке Уникальности
 
         ' Always True when adding, so only the Not modeSave test at the branch below separates
         ' adds from edits.
-        Dim flag_madification = m_ИзмТолькоНеВажныеЧасти(modeSave) '0-есть изменения   1-нет изменений
+        Dim flag_modification = m_ИзмТолькоНеВажныеЧасти(modeSave) '0-есть изменения   1-нет изменений
 
         Using conn As New System.Data.OleDb.OleDbConnection(String.Format(strConnBD, strBD))
             values_dictionary = New Dictionary(Of String, String)
@@ -403,7 +403,7 @@ Public Class frmAdd
                 ' place. The WHERE clause is built from the form's key values, which are known
                 ' here to equal the grid row's. Any other case (an add, or an edit that changes a
                 ' key) goes through the duplicate check, then delete and insert.
-                If Not modeSave And flag_madification Then
+                If Not modeSave And flag_modification Then
 
                     Dim values = New Dictionary(Of String, String)
 
@@ -411,7 +411,7 @@ Public Class frmAdd
                         values.Add("Площадь", txtbox_Площадь.Text.ToString)
                     ElseIf modeF = "2" Then
                         values.Add("Аттестация", IIf(cmbox_Аттестация.SelectedItem.ToString = "да", "True", "False"))
-                        values.Add("Семеношение", IIf(cmbox_Сенокошение.SelectedItem.ToString = "да", "True", "False"))
+                        values.Add("Семеношение", IIf(cmbox_Семеношение.SelectedItem.ToString = "да", "True", "False"))
                         values.Add("Количество", txtbox_Количество.Text.ToString)
                     Else
                     End If
@@ -437,8 +437,8 @@ Public Class frmAdd
                     ' In an edit this path is reached only when a key changed. A count above zero
                     ' therefore means another record already has the new key. Nothing has been
                     ' written in the transaction at this point.
-                    rowNotUnicName = cmd.ExecuteScalar
-                    If rowNotUnicName > 0 Then
+                    rowNotUniqueName = cmd.ExecuteScalar
+                    If rowNotUniqueName > 0 Then
                         MsgBox("Такая запись уже существует!", MsgBoxStyle.Exclamation, "НЕ сохранено")
                         Return False
                     Else
@@ -485,7 +485,7 @@ Public Class frmAdd
                             ' The parameter order is subject, district, the four location fields,
                             ' the code, then Площадь or Количество. This matches the order of the
                             ' column list.
-                            valueText &= ", " & IIf(cmbox_Аттестация.SelectedItem.ToString = "да", "True", "False") & ", " & IIf(cmbox_Сенокошение.SelectedItem.ToString = "да", "True", "False") & ", ?"
+                            valueText &= ", " & IIf(cmbox_Аттестация.SelectedItem.ToString = "да", "True", "False") & ", " & IIf(cmbox_Семеношение.SelectedItem.ToString = "да", "True", "False") & ", ?"
                             insertValues.Add(txtbox_Количество.Text.ToString)
                         Else
                         End If

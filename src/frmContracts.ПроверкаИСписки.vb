@@ -9,11 +9,11 @@ Partial Public Class frmContracts
                 IO.File.Create(mdlПараметры.fileErrors).Close()
             End If
             Dim nameCol As String = ""
-            Dim caprionCol As String = ""
+            Dim captionCol As String = ""
             Dim valColCurStr As Decimal = Nothing
-            Dim cd_Str As String = ""
+            Dim cd_Sub As String = ""
             Dim cd_Les As String = ""
-            Dim cdVidriba As String = ""
+            Dim cd_Stroki As String = ""
             Dim valPlan As Decimal = Nothing
             Dim SumStrArr As New List(Of String)
             Dim indCurrentItem As Integer = 0
@@ -31,9 +31,9 @@ Partial Public Class frmContracts
             ' "-".PadLeft(30) gives 29 spaces and one dash, 30 characters in all.
             mdlOption.WriterTXT(mdlПараметры.fileErrors, "-".PadLeft(30), False)
             For i = 0 To dtGrid.Rows.Count - 1
-                cd_Str = dtGrid.Rows(i).Cells("КодСубъектаРФ").Value.ToString
+                cd_Sub = dtGrid.Rows(i).Cells("КодСубъектаРФ").Value.ToString
                 cd_Les = dtGrid.Rows(i).Cells("КодЛесничества").Value.ToString
-                cdVidriba = dtGrid.Rows(i).Cells("КодСтроки").Value.ToString '(Код вкладки I в RALROLIA-DORRERA)
+                cd_Stroki = dtGrid.Rows(i).Cells("КодСтроки").Value.ToString '(Код вкладки I в RALROLIA-DORRERA)
                 If mdlПараметры.номерГЛР_безООПТ = "15" Then '-RALROLIA_ХХХ_п1
                     ' The dictionary is rebuilt for every row, so it holds exactly one rule:
                     ' "Меньше" for register 15, "БольшеСуммы" for register 16.
@@ -51,7 +51,7 @@ Partial Public Class frmContracts
                     ' keys and captions.
                     For j = indColStart To dtGrid.Columns.Count - 1
                         nameCol = dtGrid.Columns(j).Name.ToString
-                        caprionCol = dtGrid.Columns(j).HeaderText.ToString
+                        captionCol = dtGrid.Columns(j).HeaderText.ToString
                         valColCurStr = dtGrid.Rows(i).Cells(nameCol).Value
                         If mdlПараметры.номерГЛР_безООПТ = "15" Then
 
@@ -59,7 +59,7 @@ Partial Public Class frmContracts
                             Dim foundRows() As DataRow
                             ' For register 15 the rule cell holds a single row code, and the codes
                             ' are put inside single quotes in the filter text.
-                            foundRows = mdlПараметры.ds.Tables("Данные").Select(String.Format("КодСубъектаРФ='{0}' AND КодЛесничества='{1}' AND КодВидыМероприятий='{2}'", cd_Str, cd_Les, d.Value))
+                            foundRows = mdlПараметры.ds.Tables("Данные").Select(String.Format("КодСубъектаРФ='{0}' AND КодЛесничества='{1}' AND КодВидыМероприятий='{2}'", cd_Sub, cd_Les, d.Value))
                             For Each rowsDoc In foundRows
                                 ' A mismatch is logged when the grid value is greater than the
                                 ' stored value of the same column in the referenced row.
@@ -74,7 +74,7 @@ Partial Public Class frmContracts
                                         dict_cmbIndCur.TryGetValue(cmbox_Вкладки_15.Name, indCurrentItem)
                                         mdlOption.WriterTXT(mdlПараметры.fileErrors, cmbox_Вкладки_15.Items(indCurrentItem)(1).ToString.ToUpper, True) 'название RALROLIA     Item(1)='Наименование RALROLIA'
                                     End If
-                                    mdlOption.WriterTXT(mdlПараметры.fileErrors, String.Format(ErrorText, caprionCol, cdVidriba, d.Key.ToUpper, "е", rowsDoc("КодСтроки").ToString), True)
+                                    mdlOption.WriterTXT(mdlПараметры.fileErrors, String.Format(ErrorText, captionCol, cd_Stroki, d.Key.ToUpper, "е", rowsDoc("КодСтроки").ToString), True)
                                     isDirty = True
                                 End If
                             Next
@@ -90,7 +90,7 @@ Partial Public Class frmContracts
                                 '(RALROLIA-DORRERA в БД)
                                 valPlan += (From row As DataRow In ds.Tables("Данные") Where _
                                 (
-                                row("КодСубъектаРФ").ToString = cd_Str AndAlso
+                                row("КодСубъектаРФ").ToString = cd_Sub AndAlso
                                 row("КодЛесничества").ToString = cd_Les AndAlso
                                 row("КодВидыМероприятий").ToString = strNumStr
                                 ) Select CDec(row(nameCol).ToString)).Sum
@@ -106,7 +106,7 @@ Partial Public Class frmContracts
                                     dict_cmbIndCur.TryGetValue(cmbox_Вкладки_16.Name, indCurrentItem)
                                     mdlOption.WriterTXT(mdlПараметры.fileErrors, cmbox_Вкладки_16.Items(indCurrentItem)(1).ToString.ToUpper, True) 'название RALROLIA     Item(0)='Показатель' Item(1)='Наименование RALROLIA'
                                 End If
-                                mdlOption.WriterTXT(mdlПараметры.fileErrors, String.Format(ErrorText, caprionCol, cdVidriba, "равен или БОЛЬШЕ суммарного", "ах", String.Join(",", nameStrArr)), True)
+                                mdlOption.WriterTXT(mdlПараметры.fileErrors, String.Format(ErrorText, captionCol, cd_Stroki, "равен или БОЛЬШЕ суммарного", "ах", String.Join(",", nameStrArr)), True)
                                 isDirty = True
                             End If
                         Else
@@ -263,22 +263,21 @@ Partial Public Class frmContracts
             Dim cd_Les As String
             Dim cd_Vrubki As String = ""
             Dim accSum As Decimal = Nothing
-            Dim cd_Str As String = ""
-            Dim arrLesku As New List(Of String)
-            cd_Str = mdlПараметры.КодСубъекта
+            Dim cd_Sub As String = ""
+            Dim listLes As New List(Of String)
+            cd_Sub = mdlПараметры.КодСубъекта
             If Not updAll Then
                 ' Without updAll only the selected forestry is recalculated; with it, every
                 ' forestry of the subject found in Данные.
-                arrLesku.Add(cmbox_Лесничество.SelectedItem(1).ToString)
+                listLes.Add(cmbox_Лесничество.SelectedItem(1).ToString)
             Else
-                arrLesku = (From row As DataRow In mdlПараметры.ds.Tables("Данные") Where _
-                            row("КодСубъектаРФ").ToString = cd_Str
+                listLes = (From row As DataRow In mdlПараметры.ds.Tables("Данные") Where _
+                            row("КодСубъектаРФ").ToString = cd_Sub
                             Select codeLes = row("КодЛесничества").ToString).Distinct.ToList
             End If
-            For Each lss In arrLesku
-                cd_Les = lss
+            For Each cd_Les In listLes
                 ' Only rows whose КодВидаРубок starts with 3 receive sums.
-                Dim foundRows() As DataRow = mdlПараметры.ds.Tables("Данные").Select("КодВидаРубок Like '3*' AND КодСубъектаРФ ='" & cd_Str & "' AND КодЛесничества ='" & cd_Les & "'")
+                Dim foundRows() As DataRow = mdlПараметры.ds.Tables("Данные").Select("КодВидаРубок Like '3*' AND КодСубъектаРФ ='" & cd_Sub & "' AND КодЛесничества ='" & cd_Les & "'")
                 For Each rowC As DataRow In foundRows
                     cd_Vrubki = CStr(rowC("КодВидаРубок"))
                     ' Columns 0 to 10 are left as they are; every column from index 11 on is
@@ -290,7 +289,7 @@ Partial Public Class frmContracts
                         ' 30; so 10 and 20 count, while 15, 30 and 100 do not. A non-numeric code
                         ' makes Mod fail.
                         accSum = (From row As DataRow In mdlПараметры.ds.Tables("Данные") Where _
-                                        (row("КодСубъектаРФ").ToString = cd_Str AndAlso
+                                        (row("КодСубъектаРФ").ToString = cd_Sub AndAlso
                                         row("КодЛесничества").ToString = cd_Les AndAlso
                                         Mid(row("КодВидаРубок").ToString, 2) = Mid(cd_Vrubki, 2) AndAlso
                                         row("КодСтроки").ToString Mod 10 = 0 AndAlso row("КодСтроки").ToString <> "30" AndAlso CStr(row("КодСтроки").ToString).Length = 2

@@ -294,8 +294,6 @@ Partial Public Class frmContracts
 
             With Me.dtGrid
                 If {"15", "16", "8"}.Contains(номерГЛР_безООПТ) Then
-                    'Make parts of contracts are read only
-
                     For rowInd As Integer = 0 To dtGrid.Rows.Count - 1
                         ' Rows whose Доступ is False get every data column from indColStart onward
                         ' locked and greyed.
@@ -314,18 +312,18 @@ Partial Public Class frmContracts
                 If номерГЛР = "4" Then
                     For rowInd As Integer = 0 To Me.dtGrid.Rows.Count - 1
 
-                        Dim lisClmn As List(Of String)                           'СПИСОК ПЕРЕМЕННЫХ С НАЗВАНИЯМИ КОЛОНОК В КОНТРАКТЕ (СОГЛАШЕНИИ)
+                        Dim lockedColumns As List(Of String)                     'СПИСОК КОЛОНОК, ЗАКРЫВАЕМЫХ В СТРОКЕ
 
                         ' The total row is found by its text " ИТОГО", including the leading
                         ' space. In that row the totals are locked; in other rows the requisites
                         ' are locked.
                         If .Rows.Item(rowInd).Cells("НаименованиеУчЛесничества").Value.ToString = " ИТОГО" Then         'СМОТРИМ ИТОГОВУЮ СТРОКУ
-                            lisClmn = listControl_Total
+                            lockedColumns = listControl_Total
                         Else
-                            lisClmn = listControl_Quarter
+                            lockedColumns = listControl_Quarter
                         End If
 
-                        For Each col In lisClmn
+                        For Each col In lockedColumns
                             .Rows.Item(rowInd).Cells(col).ReadOnly = True
                             .Rows.Item(rowInd).Cells(col).Style.BackColor = Color.Gainsboro
                         Next
@@ -350,14 +348,14 @@ Partial Public Class frmContracts
 
                     ' Code "20" shows the seedling columns and hides Площадь and Наименование. Any
                     ' other code does the reverse.
-                    Dim isLeased As Boolean = cmbox_Вкладки_14.SelectedItem(0).ToString <> "20"
+                    Dim showObjects As Boolean = cmbox_Вкладки_14.SelectedItem(0).ToString <> "20"
 
-                    For Each column_Total In listControl_Seedling
-                        .Columns(column_Total).Visible = Not isLeased
+                    For Each colName In listControl_Seedling
+                        .Columns(colName).Visible = Not showObjects
                     Next
 
-                    For Each column_Total In listControl_Объекты
-                        .Columns(column_Total).Visible = isLeased
+                    For Each colName In listControl_Объекты
+                        .Columns(colName).Visible = showObjects
                     Next
                 End If
             End With

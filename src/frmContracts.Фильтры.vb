@@ -35,9 +35,9 @@ Partial Public Class frmContracts
 
                     ' Names that the grid lacks are skipped, so one hide list can serve grids with
                     ' different column sets.
-                    For Each dealer As String In hideList
-                        If .Columns.Contains(dealer) Then
-                            .Columns.Item(dealer).Visible = False
+                    For Each colName As String In hideList
+                        If .Columns.Contains(colName) Then
+                            .Columns.Item(colName).Visible = False
                         End If
                     Next
                 Else

@@ -129,7 +129,7 @@ Public Class frmMain
 #End Region
 
 
-    Private Sub btn_Дог24ОИП_Click(sender As Object, e As EventArgs) Handles btn_Ввод.Click
+    Private Sub btn_Ввод_Click(sender As Object, e As EventArgs) Handles btn_Ввод.Click
         Dim d As New frmContracts
         d.modeForm = 0
 

@@ -89,7 +89,7 @@ Module mdlOption
                                                            {"14", ""}}
         Dim listClearColumns As New List(Of String) From {"ВидПраваПользования", "Наименование", "ЕдИзмЛ", "Доступ", "Сумма", "НомерВкладки", "Вкладки", "Сумма2", "Меньше", "КодСтроки", "БольшеСуммы"}
         Dim where As String = ""
-        Dim listRemoveColumns As String = ""
+        Dim strColumns As String = ""
         ' Form 14 is never written back from here and always reports success.
         If номерГЛР = "14" Then Return True
         ' Pushes a pending grid edit into ds before the rows are read.
@@ -125,21 +125,21 @@ Module mdlOption
                         End If
 
                     Next
-                    Dim strRemCols As String = ""
+                    Dim strParams As String = ""
                     Dim listColNames As List(Of String) = dtMerge.Columns.Cast(Of DataColumn).Select(Function(col) col.ColumnName).ToList()
                     ' The column list is fixed after removal, and the ? placeholders follow the
                     ' same order.
-                    listRemoveColumns = String.Join(",", listColNames)
+                    strColumns = String.Join(",", listColNames)
                     For Each dr As DataRow In dtMerge.Rows
-                        strRemCols = ""
+                        strParams = ""
                         query.Parameters.Clear()
                         For i As Integer = 0 To dtMerge.Columns.Count - 1
-                            strRemCols += ",?"
+                            strParams += ",?"
                             ' Empty values in columns whose name contains "Дата" are sent as
                             ' DBNull. Every other value is sent as text and converted by Jet.
                             query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtMerge.Columns(i).ColumnName.ToString.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
                         Next
-                        query.CommandText = String.Format("INSERT INTO Данные_{0}ГЛР ({1}) VALUES ({2})", номерГЛР_безООПТ, listRemoveColumns, strRemCols.Substring(1))
+                        query.CommandText = String.Format("INSERT INTO Данные_{0}ГЛР ({1}) VALUES ({2})", номерГЛР_безООПТ, strColumns, strParams.Substring(1))
                         query.ExecuteNonQuery()
 
                     Next
@@ -160,7 +160,7 @@ Module mdlOption
 #End Region
 #Region "Импорт данных из 6 оипа  --  Взять6ОИП(codeSub As String, codeLesn As String)"
     Public Sub Взять6ОИП(ByVal codeSub As String, ByVal codeLesn As String)
-        Dim SQLReaderAccess As OleDbDataAdapter
+        Dim adapterAccess As OleDbDataAdapter
 
         Dim obmen As String = ""
         Dim countNeedRecord As Integer = 0
@@ -198,10 +198,10 @@ Module mdlOption
                             ' aliases are the column names of Данные_9ГЛР.
                             Dim strSelect As String = String.Format("SELECT Dog.КодСубъектаРФ, Dog.КодЛесничества, Dog.КодВидПраваПользования AS КодВидПраваПользования, Sum(IIf(Wood.ll4_01 Is Null,0,Wood.ll4_01)) AS Древесина, Sum(IIf([LL9].[ll4_91] Is Null,0,[LL9].[ll4_91]/1000)) AS ДревОст, Sum(IIf(NoWood.ll4_13 Is Null,0,NoWood.ll4_13)) AS Живица, Sum(IIf(NoWood.ll1_14 Is Null,0,NoWood.ll1_14)) AS НедрРес, Sum(IIf(NoWood.ll1_23 Is Null,0,NoWood.ll1_23)) AS ПищРес, Sum(IIf(NoWood.ll1_32 Is Null,0,NoWood.ll1_32)) AS Охота, Sum(IIf(NoWood.ll1_33 Is Null,0,NoWood.ll1_33)) AS СелХоз, Sum(IIf(NoWood.ll1_40 Is Null,0,NoWood.ll1_40)) AS Наука, Sum(IIf(NoWood.ll1_41 Is Null,0,NoWood.ll1_41)) AS Рекреац, Sum(IIf(NoWood.ll1_42 Is Null,0,NoWood.ll1_42)) AS ЛеснПлант, Sum(IIf(NoWood.ll1_43 Is Null,0,NoWood.ll1_43)) AS ПлодЯгод, 0 AS Саженцы, Sum(IIf(NoWood.ll1_44 Is Null,0,NoWood.ll1_44)) AS Геолог, Sum(IIf(NoWood.ll1_45 Is Null,0,NoWood.ll1_45)) AS Водохран, Sum(IIf(NoWood.ll1_46 Is Null,0,NoWood.ll1_46)) AS ЛинОбъект, Sum(IIf(NoWood.ll1_47 Is Null,0,NoWood.ll1_47)) AS ДревИные, Sum(IIf(NoWood.ll1_48 Is Null,0,NoWood.ll1_48)) AS Религия, Sum(IIf(NoWood.ll1_49 Is Null,0,NoWood.ll1_49)) AS ИныеВиды, Sum(IIf(NoWood.ИзыскательскиеРаботы Is Null,0,NoWood.ИзыскательскиеРаботы)) AS ИзыскательскиеРаботы FROM ((Договоры AS Dog LEFT JOIN (SELECT КодСубъектаРФ, КодЛесничества, НомерДоговора, ДатаДоговора, Sum(IIf([КодВидИcпользованияЛесов]='01000',[ВсегоФактВсего],0))/1000 AS ll4_01, Sum(IIf([КодВидИcпользованияЛесов]='01100',[ВсегоФактВсего],0))/1000 AS ll4_02, Sum(IIf([КодВидИcпользованияЛесов]='01200',[ВсегоФактВсего],0))/1000 AS ll4_03, Sum(IIf([КодВидИcпользованияЛесов]='01300',[ВсегоФактВсего],0))/1000 AS ll4_04 FROM ОбъемыЗаготовкиДревесины IN '{0}' GROUP BY КодСубъектаРФ, КодЛесничества, НомерДоговора, ДатаДоговора)  AS Wood ON (Dog.КодСубъектаРФ = Wood.КодСубъектаРФ) AND (Dog.КодЛесничества = Wood.КодЛесничества) AND (Dog.НомерДоговора = Wood.НомерДоговора) AND (Dog.ДатаДоговора = Wood.ДатаДоговора)) LEFT JOIN (SELECT КодСубъектаРФ, КодЛесничества, НомерДоговора, ДатаДоговора, Sum(IIf([КодВидИcпользованияЛесов]='02000',[ФактЗаготовлено],0)) AS ll4_13, Sum(IIf([КодВидИcпользованияЛесов]='03000',[ПлощадьФакИспольз],0)) AS ll1_14, Sum(IIf([КодВидИcпользованияЛесов]='04000',[ПлощадьФакИспольз],0)) AS ll1_23, Sum(IIf([КодВидИcпользованияЛесов]='05000',[ПлощадьФакИспольз],0)) AS ll1_32, Sum(IIf([КодВидИcпользованияЛесов]='06000',[ПлощадьФакИспольз],0)) AS ll1_33, Sum(IIf([КодВидИcпользованияЛесов]='07000',[ПлощадьФакИспольз],0)) AS ll1_40, Sum(IIf([КодВидИcпользованияЛесов]='08000',[ПлощадьФакИспольз],0)) AS ll1_41, Sum(IIf([КодВидИcпользованияЛесов]='09000',[ПлощадьФакИспольз],0)) AS ll1_42, Sum(IIf([КодВидИcпользованияЛесов]='10000',[ПлощадьФакИспольз],0)) AS ll1_43, Sum(IIf([КодВидИcпользованияЛесов]='12000',[ПлощадьФакИспольз],0)) AS ll1_44, Sum(IIf([КодВидИcпользованияЛесов]='13000',[ПлощадьФакИспольз],0)) AS ll1_45, Sum(IIf([КодВидИcпользованияЛесов]='14000',[ПлощадьФакИспольз],0)) AS ll1_46, Sum(IIf([КодВидИcпользованияЛесов]='15000',[ПлощадьФакИспольз],0)) AS ll1_47, Sum(IIf([КодВидИcпользованияЛесов]='16000',[ПлощадьФакИспольз],0)) AS ll1_48, Sum(IIf([КодВидИcпользованияЛесов]='17000',[ПлощадьФакИспольз],0)) AS ll1_49, Sum(IIf([КодВидИcпользованияЛесов]='18000',[ПлощадьФакИспольз],0)) AS ИзыскательскиеРаботы FROM ОбъемыЗаготовкиНеДревесины IN '{0}' GROUP BY КодСубъектаРФ, КодЛесничества, НомерДоговора, ДатаДоговора)  AS NoWood ON (Dog.ДатаДоговора = NoWood.ДатаДоговора) AND (Dog.НомерДоговора = NoWood.НомерДоговора) AND (Dog.КодЛесничества = NoWood.КодЛесничества) AND (Dog.КодСубъектаРФ = NoWood.КодСубъектаРФ)) LEFT JOIN (SELECT КодСубъектаРФ, КодЛесничества, НомерДоговора, ДатаДоговора, Sum(ФактЗаготовленоДревесины) AS ll4_91 FROM ОбъемыЗаготовкиНеДревесины IN '{0}' WHERE (((КодВидИcпользованияЛесов) Like '%000%')) GROUP BY КодСубъектаРФ, КодЛесничества, НомерДоговора, ДатаДоговора)  AS LL9 ON (Dog.ДатаДоговора = LL9.ДатаДоговора) AND (Dog.НомерДоговора = LL9.НомерДоговора) AND (Dog.КодЛесничества = LL9.КодЛесничества) AND (Dog.КодСубъектаРФ = LL9.КодСубъектаРФ) IN '{0}' GROUP BY Dog.КодСубъектаРФ, Dog.КодЛесничества, Dog.КодВидПраваПользования;", _
                                                                nameBD)
-                            SQLReaderAccess = New OleDbDataAdapter(strSelect, con)
+                            adapterAccess = New OleDbDataAdapter(strSelect, con)
 
                             Dim tableImport As New DataTable("Данные_")
-                            SQLReaderAccess.Fill(tableImport)
+                            adapterAccess.Fill(tableImport)
                             countNeedRecord = tableImport.Rows.Count
                             ' A file that yields no contracts aborts the import before anything is
                             ' deleted.
@@ -228,10 +228,10 @@ Module mdlOption
                             tran.Commit()
                             ' Re-reads the table after the insert. importRecord therefore includes
                             ' the kept type-'4' rows and can exceed countNeedRecord.
-                            SQLReaderAccess = New OleDbDataAdapter("SELECT * FROM Данные_9ГЛР" & IIf(codeLes_file = "*", "", " WHERE КодЛесничества=?"), con)
-                            If codeLes_file <> "*" Then SQLReaderAccess.SelectCommand.Parameters.AddWithValue("@codeLes", codeLes_file)
+                            adapterAccess = New OleDbDataAdapter("SELECT * FROM Данные_9ГЛР" & IIf(codeLes_file = "*", "", " WHERE КодЛесничества=?"), con)
+                            If codeLes_file <> "*" Then adapterAccess.SelectCommand.Parameters.AddWithValue("@codeLes", codeLes_file)
                             tableImport = New DataTable("Данные_")
-                            SQLReaderAccess.Fill(tableImport)
+                            adapterAccess.Fill(tableImport)
                             importRecord = tableImport.Rows.Count
                             WriterTXT(fileProtocol, String.Format("{0}{1}{2} договоров из {3}", "ИМПОРТИРОВАНО:", "  ", countNeedRecord.ToString, importRecord.ToString))
                             queryDeleteImportTables.Dispose()
@@ -271,10 +271,10 @@ Module mdlOption
                 conBase.Open()
                 Dim datatable As DataTable = conBase.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
 
-                For nameCol As Integer = 0 To datatable.Rows.Count - 1
-                    Console.WriteLine(datatable.Rows(nameCol)("TABLE_NAME").ToString)
+                For rowInd As Integer = 0 To datatable.Rows.Count - 1
+                    Console.WriteLine(datatable.Rows(rowInd)("TABLE_NAME").ToString)
                     For index As Integer = 0 To listTables.Count - 1
-                        If datatable.Rows(nameCol)("TABLE_NAME").ToString = listTables(index) Then
+                        If datatable.Rows(rowInd)("TABLE_NAME").ToString = listTables(index) Then
                             countTable += 1
                         End If
                     Next
@@ -285,16 +285,16 @@ Module mdlOption
                 ' either table is empty no row is read, the checks are skipped, "" is returned and
                 ' codeLes_file is left unchanged.
                 Dim QueryCommand As New OleDbCommand("SELECT с_Вход.КодСубъектаРФ, с_Вход.КодЛесничества, с_Версия.Версия, с_Версия.КодБазы FROM с_Версия, с_Вход;", conBase)
-                Dim READball As OleDbDataReader = QueryCommand.ExecuteReader()
-                If READball.HasRows Then
-                    Do While (READball.Read())
-                        If КодСубъекта <> READball(0) Then Return "Загружаемая бд по другому субъекту! " & vbNewLine & "Загрузка невозможна."
-                        codeLes_file = READball(1)
+                Dim reader As OleDbDataReader = QueryCommand.ExecuteReader()
+                If reader.HasRows Then
+                    Do While (reader.Read())
+                        If КодСубъекта <> reader(0) Then Return "Загружаемая бд по другому субъекту! " & vbNewLine & "Загрузка невозможна."
+                        codeLes_file = reader(1)
                         ' When this workstation is set to all forestries ("*"), a file for any
                         ' forestry of the subject is accepted.
                         If КодЛесничества <> "*" And КодЛесничества <> codeLes_file Then Return "Загружаемая бд по другому лесничеству! " & vbNewLine & "Загрузка невозможна."
                         ' КодБазы must be exactly "90", otherwise the file is rejected.
-                        If "90" <> READball(3) Then Return "Загружаемая бд не 6 DORRERA! " & vbNewLine & "Загрузка невозможна."
+                        If "90" <> reader(3) Then Return "Загружаемая бд не 6 DORRERA! " & vbNewLine & "Загрузка невозможна."
                     Loop
                 End If
 
@@ -366,7 +366,7 @@ Module mdlOption
         Dim sqlStr As String = ""
         Dim nameTable As New List(Of String) From {"Данные_" & номерГЛР_безООПТ & "ГЛР"}
         Dim obmen As String = ""
-        Dim SQLReader As OleDbDataAdapter
+        Dim adapter As OleDbDataAdapter
         Dim sqlWhereImport As String = "FROM {0} WHERE КодСубъектаРФ=?" & IIf(codeLesn = "*", "", " AND КодЛесничества =?")
         Dim connImportBase As OleDbConnection = New OleDbConnection(String.Format(strConnBD, strBD))
         Dim countNeedRecord As Integer = 0
@@ -406,12 +406,12 @@ Module mdlOption
                 Using connSourceBase As OleDbConnection = New OleDbConnection(String.Format(strConnBD, nameBD))
                     connSourceBase.Open()
                     For Each nmTable As String In nameTable
-                        SQLReader = New OleDbDataAdapter(String.Format("SELECT * " & sqlWhereImport, nmTable), connSourceBase)
-                        SQLReader.SelectCommand.Parameters.AddWithValue("@codeSub", If(codeSub, ""))
-                        If codeLesn <> "*" Then SQLReader.SelectCommand.Parameters.AddWithValue("@codeLesn", If(codeLesn, ""))
-                        Using SQLReader
+                        adapter = New OleDbDataAdapter(String.Format("SELECT * " & sqlWhereImport, nmTable), connSourceBase)
+                        adapter.SelectCommand.Parameters.AddWithValue("@codeSub", If(codeSub, ""))
+                        If codeLesn <> "*" Then adapter.SelectCommand.Parameters.AddWithValue("@codeLesn", If(codeLesn, ""))
+                        Using adapter
                             Dim loadTable As DataTable = New DataTable(nmTable)
-                            SQLReader.Fill(loadTable)
+                            adapter.Fill(loadTable)
                             If tableForImport.Tables.Contains(nmTable) Then
                                 ds.Tables.Remove(nmTable)
                             End If
@@ -555,20 +555,20 @@ Module mdlOption
                 conBase.Open()
                 Dim datatable As DataTable = conBase.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
 
-                For nameCol As Integer = 0 To datatable.Rows.Count - 1
+                For rowInd As Integer = 0 To datatable.Rows.Count - 1
                     For index As Integer = 0 To listTables.Count - 1
-                        If datatable.Rows(nameCol)("TABLE_NAME").ToString = listTables(index) Then
+                        If datatable.Rows(rowInd)("TABLE_NAME").ToString = listTables(index) Then
                             countTable -= 1
                         End If
                     Next
                 Next
                 If countTable <> 0 Then Return "База не принадлежит АРМ " + номерГЛР + " RALROLIA или база повреждена."
                 Dim QueryCommand As New OleDbCommand("SELECT Версия.Версия, Версия.КодБазы, Вход.КодСубъектаРФ, Вход.КодЛесничества FROM Версия, Вход;", conBase)
-                Dim READball As OleDbDataReader = QueryCommand.ExecuteReader()
-                Do While (READball.Read())
+                Dim reader As OleDbDataReader = QueryCommand.ExecuteReader()
+                Do While (reader.Read())
                     ' The file's КодБазы must equal the local КодБД. The local КодБД must also
                     ' equal the code configured for номерГЛР in dict_CodesBD.
-                    If Not КодБД = CType(READball(1).ToString, String) Then
+                    If Not КодБД = CType(reader(1).ToString, String) Then
                         Return "Загружаемый файл не является файлом АРМ " + номерГЛР + " RALROLIA."
                     Else
                         Dim codeBD As String = ""
@@ -579,13 +579,13 @@ Module mdlOption
 
                     End If
 
-                    version_Imp = CType(READball(0).ToString, String)
-                    If Not codeSub = CType(READball(2).ToString, String) Then
+                    version_Imp = CType(reader(0).ToString, String)
+                    If Not codeSub = CType(reader(2).ToString, String) Then
                         Return "Загружаемый файл пренадлежит другому субъекту."
                     End If
-                    cdLes = CType(READball(3).ToString, String)
+                    cdLes = CType(reader(3).ToString, String)
                 Loop
-                READball.Close()
+                reader.Close()
 
                 Dim countData As Integer = 0
                 Dim listtable As New List(Of String) From {"Данные_" & номерГЛР_безООПТ & "ГЛР"}
@@ -594,11 +594,11 @@ Module mdlOption
                     ' Count(КодСубъектаРФ) counts non-null codes only. For form 14 both data
                     ' tables are added together, and a total of 0 rejects the file.
                     QueryCommand.CommandText = String.Format("SELECT Count(КодСубъектаРФ) AS [Cnt] FROM {0};", nameTable)
-                    READball = QueryCommand.ExecuteReader()
-                    Do While (READball.Read())
-                        countData += READball(0)
+                    reader = QueryCommand.ExecuteReader()
+                    Do While (reader.Read())
+                        countData += reader(0)
                     Loop
-                    READball.Close()
+                    reader.Close()
                 Next
                 If countData = 0 Then
                     Return "Загружаемый файл не содержит информации по выбранной организации."
@@ -647,7 +647,7 @@ Module mdlOption
     Public Sub m_ОбновлениеСписковСубЛесн(ByRef cmbox_СубъектРФ As ComboBox, ByRef cmbox_Лесничество As ComboBox, ByRef cmbox_ПериодОтчета As ComboBox, Optional Mode As Integer = 0, Optional modeForm As Integer = 4)
         Try
             Dim dvAD As DataView
-            Dim strIIF As String
+            Dim strFilter As String
 
             If Mode = 0 Then
                 dvAD = ds.Tables("Словарь_СубъектовРФ").DefaultView
@@ -683,16 +683,16 @@ Module mdlOption
             With cmbox_Лесничество
                 ' Without a saved subject the code comes from the first column of the selected
                 ' subject row.
-                strIIF = "КодСубъектаРФ='" & IIf(КодСубъекта <> "", КодСубъекта, cmbox_СубъектРФ.SelectedItem(0)) & "'"
+                strFilter = "КодСубъектаРФ='" & IIf(КодСубъекта <> "", КодСубъекта, cmbox_СубъектРФ.SelectedItem(0)) & "'"
                 If КодЛесничества <> "" And КодЛесничества <> "*" Then
-                    strIIF += " AND КодЛесничества='" + КодЛесничества + "'"
+                    strFilter += " AND КодЛесничества='" + КодЛесничества + "'"
                 Else
 
                 End If
                 ' The AND above and this OR never apply together. For example, КодСубъекта "50"
                 ' with "*" gives "КодСубъектаРФ='50' OR КодСубъектаРФ='00'".
-                If КодЛесничества = "*" Or КодЛесничества = "" Then strIIF += " OR КодСубъектаРФ='00'"
-                dvAD.RowFilter = strIIF
+                If КодЛесничества = "*" Or КодЛесничества = "" Then strFilter += " OR КодСубъектаРФ='00'"
+                dvAD.RowFilter = strFilter
                 .DataSource = dvAD
                 .DisplayMember = "НаименованиеЛесничества"
                 .ValueMember = "КодЛесничества"
@@ -711,7 +711,7 @@ Module mdlOption
     ''' <remarks></remarks>
     Public Function m_ВзятьСловари() As Boolean
         Try
-            Dim row1 As String = ""
+            Dim formNumbers As String = ""
 
             ' Name and query arrays must line up one to one. A mismatch loads nothing and returns
             ' False.
@@ -722,15 +722,15 @@ Module mdlOption
             Using con As OleDbConnection = New OleDbConnection(String.Format(strConnBD, strBD))
                 con.Open()
                 For index As Integer = 0 To listNameTbl.Count - 1
-                    row1 = listNumGLR(index)
+                    formNumbers = listNumGLR(index)
                     ' Substring test on the comma list, not a split of it. A form loads a
                     ' dictionary when its number appears anywhere in the entry.
-                    If row1.Contains(номерГЛР_безООПТ) Then
+                    If formNumbers.Contains(номерГЛР_безООПТ) Then
 
 
-                        Using dt_Slovar As OleDbDataAdapter = New OleDbDataAdapter(listQuerries(index), con)
+                        Using adapSlovar As OleDbDataAdapter = New OleDbDataAdapter(listQuerries(index), con)
                             Dim dt_table = New DataTable(listNameTbl(index))
-                            dt_Slovar.Fill(dt_table)
+                            adapSlovar.Fill(dt_table)
                             ' A reloaded dictionary replaces the ds table of the same name, so
                             ' bound views must be rebound afterwards.
                             If ds.Tables.Contains(listNameTbl(index)) Then
@@ -784,12 +784,12 @@ Module mdlOption
 
             ' tag_ is compared with the number 8, so it must be numeric text. Other text throws,
             ' and the error message below is shown.
-            Dim result__ As DialogResult = MessageBox.Show("ВНИМАНИЕ!" & vbNewLine & _
+            Dim result As DialogResult = MessageBox.Show("ВНИМАНИЕ!" & vbNewLine & _
                                                            "При " & IIf(tag_ = 8, "очистке БД", "изменении наименования организации") & " будут удалены все данные! Для продолжения нажмите ОК, чтобы отменить действие Cancel!", _
             IIf(tag_ = 8, "Очистка БД " & номерГЛР & " RALROLIA", "Смена огранизации"), MessageBoxButtons.OKCancel, _
             MessageBoxIcon.Information)
 
-            If result__ = DialogResult.Cancel Then
+            If result = DialogResult.Cancel Then
                 Return False
             End If
             Dim query As OleDb.OleDbCommand = New OleDb.OleDbCommand()
@@ -866,12 +866,12 @@ Module mdlOption
             Using con As OleDbConnection = New OleDbConnection(String.Format(strConnBD, strBD))
                 con.Open()
                 Dim QueryCommand As New OleDbCommand("SELECT * FROM ПериодОтчета", con)
-                Dim READball As OleDbDataReader = QueryCommand.ExecuteReader()
-                If READball.HasRows Then
-                    Do While (READball.Read())
+                Dim reader As OleDbDataReader = QueryCommand.ExecuteReader()
+                If reader.HasRows Then
+                    Do While (reader.Read())
                         ' Returns the first column of the first row, converted to text by the
                         ' current culture. No row or an error gives "".
-                        Return CType(READball(0), String)
+                        Return CType(reader(0), String)
                     Loop
                 End If
 
@@ -1081,17 +1081,17 @@ Module mdlOption
                 ' Cross join of Вход and Версия. With either table empty every value stays "", and
                 ' with several rows the last one wins.
                 Dim QueryCommand As New OleDbCommand("SELECT Вход.КодСубъектаРФ, Вход.КодЛесничества, Версия.Версия, Версия.КодБазы FROM Вход, Версия;", con)
-                Dim READball As OleDbDataReader = QueryCommand.ExecuteReader()
-                If READball.HasRows Then
-                    Do While (READball.Read())
+                Dim reader As OleDbDataReader = QueryCommand.ExecuteReader()
+                If reader.HasRows Then
+                    Do While (reader.Read())
 
-                        КодСубъекта = READball(0).ToString
-                        КодЛесничества = READball(1).ToString
-                        accVersionCur = READball(2).ToString
-                        КодБД = READball(3).ToString
+                        КодСубъекта = reader(0).ToString
+                        КодЛесничества = reader(1).ToString
+                        accVersionCur = reader(2).ToString
+                        КодБД = reader(3).ToString
                     Loop
                 End If
-                READball.Close()
+                reader.Close()
             End Using
             Return True
         Catch ex As Exception
@@ -1104,18 +1104,18 @@ Module mdlOption
     Public Sub СжатьБазу()
         Try
             ' Сжимает base_
-            Dim N As String = strBD, N2 As String
+            Dim pathBase As String = strBD, pathTemp As String
             Dim jetEngine As JRO.JetEngine
             ' For "base.mdb" the compacted copy is "base_Temp.mdb". It must not exist before
             ' CompactDatabase runs.
-            N2 = Left(N, Len(N) - 4) & "_Temp" & Right(N, 4)
+            pathTemp = Left(pathBase, Len(pathBase) - 4) & "_Temp" & Right(pathBase, 4)
             jetEngine = New JRO.JetEngineClass()
             ' Engine Type=5 writes the Jet 4.0 format. The base must not be open elsewhere while
             ' it is compacted.
-            jetEngine.CompactDatabase(" Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & N & ";Jet OLEDB:Engine Type=5", " Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & N2 & ";Jet OLEDB:Engine Type=5")
+            jetEngine.CompactDatabase(" Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & pathBase & ";Jet OLEDB:Engine Type=5", " Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & pathTemp & ";Jet OLEDB:Engine Type=5")
             ' The compacted copy replaces the base and the temporary file is then deleted.
-            FileCopy(N2, N)
-            Kill(N2)
+            FileCopy(pathTemp, pathBase)
+            Kill(pathTemp)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -1238,7 +1238,7 @@ Module mdlOption
         Dim dictDic As New Dictionary(Of String, String) From {{1, "Словарь_УчастковыхЛесничеств"},
                                                              {3, "Словарь_СубъектовРФ"},
                                                              {2, "Словарь_Лесничеств"}}
-        Dim str1 As String = ""
+        Dim strParams As String = ""
         Try
             Cursor.Current = Cursors.WaitCursor
             Dim open As New OpenFileDialog
@@ -1262,39 +1262,39 @@ Module mdlOption
                         Dim query As OleDb.OleDbCommand = New OleDb.OleDbCommand()
                         query.Connection = con
                         query.Transaction = tran
-                        Dim conSourse As OleDbConnection = Nothing
+                        Dim conSource As OleDbConnection = Nothing
                         Try
                             Dim strConn As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & .FileName & _
                             ";Extended Properties=""Excel 8.0;HDR=YES;"""
-                            conSourse = New OleDbConnection(strConn)
-                            conSourse.Open()
+                            conSource = New OleDbConnection(strConn)
+                            conSource.Open()
                             Dim fromDic As String
                             Dim toDic As String
-                            Dim strDel As String
-                            Dim dtSursce As DataTable
-                            Dim adapSurce As OleDbDataAdapter
-                            Dim queryExsel As OleDbCommand
+                            Dim strColumns As String
+                            Dim dtSource As DataTable
+                            Dim adapSource As OleDbDataAdapter
+                            Dim queryExcel As OleDbCommand
                             For Each dicAcc As KeyValuePair(Of String, String) In dictDic
                                 fromDic = "[" & dicAcc.Value & "$]"
                                 toDic = dicAcc.Value
-                                strDel = GetColumns(dicAcc.Key)
+                                strColumns = GetColumns(dicAcc.Key)
                                 query.Parameters.Clear()
                                 query.CommandText = "DELETE * FROM " & toDic
                                 query.ExecuteNonQuery()
-                                queryExsel = New OleDbCommand("SELECT " & strDel & " FROM " & fromDic, conSourse)
-                                dtSursce = New DataTable()
-                                adapSurce = New OleDbDataAdapter(queryExsel)
-                                adapSurce.Fill(dtSursce)
-                                For Each dr As DataRow In dtSursce.Rows
-                                    str1 = ""
+                                queryExcel = New OleDbCommand("SELECT " & strColumns & " FROM " & fromDic, conSource)
+                                dtSource = New DataTable()
+                                adapSource = New OleDbDataAdapter(queryExcel)
+                                adapSource.Fill(dtSource)
+                                For Each dr As DataRow In dtSource.Rows
+                                    strParams = ""
                                     query.Parameters.Clear()
-                                    For i As Integer = 0 To dtSursce.Columns.Count - 1
-                                        str1 += ",?"
+                                    For i As Integer = 0 To dtSource.Columns.Count - 1
+                                        strParams += ",?"
                                         ' Values are written as text. Only empty values in "Дата"
                                         ' columns become DBNull.
-                                        query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtSursce.Columns(i).ColumnName.ToString.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
+                                        query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtSource.Columns(i).ColumnName.ToString.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
                                     Next
-                                    query.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", toDic, strDel, str1.Substring(1))
+                                    query.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", toDic, strColumns, strParams.Substring(1))
                                     query.ExecuteNonQuery()
                                 Next
                             Next
@@ -1310,12 +1310,12 @@ Module mdlOption
                             query.ExecuteNonQuery()
 
                             tran.Commit()
-                            conSourse.Close()
+                            conSource.Close()
                         Catch ex As Exception
                             tran.Rollback()
                             MsgBox(ex.Message)
                         Finally
-                            If conSourse IsNot Nothing Then conSourse.Close()
+                            If conSource IsNot Nothing Then conSource.Close()
                             con.Close()
                             query.Dispose()
                         End Try
@@ -1421,19 +1421,19 @@ Module mdlOption
                 query.Transaction = tran
                 '############### Есть ли в базе такая таблица
                 Dim nameTable As String = "Данные_" & номерГЛР_безООПТ & "ГЛР2"
-                Dim IDTable As Boolean = False
+                Dim tableExists As Boolean = False
                 Dim tableDB As DataTable = conn.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
 
-                For nameCol As Integer = 0 To tableDB.Rows.Count - 1
+                For rowInd As Integer = 0 To tableDB.Rows.Count - 1
                     For index As Integer = 0 To listTables.Count - 1
-                        If tableDB.Rows(nameCol)("TABLE_NAME").ToString = nameTable Then
-                            IDTable = True
+                        If tableDB.Rows(rowInd)("TABLE_NAME").ToString = nameTable Then
+                            tableExists = True
                         End If
                     Next
                 Next
 
                 '############### -----
-                If IDTable Then
+                If tableExists Then
                     query.CommandText = String.Format("DROP TABLE {0}", nameTable)
                     query.ExecuteNonQuery()
                 End If
@@ -1535,19 +1535,19 @@ Module mdlOption
                 tran.Commit()
 
                 '############### Есть ли в базе такая таблица
-                IDTable = False
+                tableExists = False
                 tableDB = conn.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
 
-                For nameCol As Integer = 0 To tableDB.Rows.Count - 1
+                For rowInd As Integer = 0 To tableDB.Rows.Count - 1
                     For index As Integer = 0 To listTables.Count - 1
-                        If tableDB.Rows(nameCol)("TABLE_NAME").ToString = nameTable Then
-                            IDTable = True
+                        If tableDB.Rows(rowInd)("TABLE_NAME").ToString = nameTable Then
+                            tableExists = True
                         End If
                     Next
                 Next
 
                 '############### -----
-                If IDTable Then
+                If tableExists Then
                     query.CommandText = String.Format("DROP TABLE {0}", nameTable)
                     query.ExecuteNonQuery()
                 End If
