@@ -114,7 +114,7 @@ Partial Module L_Отчёты
 
             ' Month and day are not zero-padded, so month 3, day 7 gives a folder name ending
             ' "_3_7".
-            nameFolder = CStr(Year(Now)) & "_" & CStr(Month(Now)) & "_" & CStr(Microsoft.VisualBasic.DateAndTime.Day(Now))
+            nameFolder = Year(Now) & "_" & Month(Now) & "_" & Microsoft.VisualBasic.DateAndTime.Day(Now)
 
             ' The period text from the form goes into both the header cell and the file name.
             myFileName = System.IO.Directory.GetCurrentDirectory() & "\Выходные_документы\" & nameFolder & "\9_RALROLIA_" & mySub & "_00_" & frmMain.cmbox_ПериодОтчета.Text & ".xls"

@@ -74,17 +74,17 @@ Public Class frmAdd
                                    cmbox_Объект.SelectedItem(0).ToString, _
                                    "", _
                                    cmbox_УчЛесво.SelectedItem?(3).ToString,
-                                   txtbox_Урочище.Text.ToString, _
-                                   txtbox_Квартал.Text.ToString, _
-                                   txtbox_Выдел.Text.ToString)
+                                   txtbox_Урочище.Text, _
+                                   txtbox_Квартал.Text, _
+                                   txtbox_Выдел.Text)
         Else
             Me.refMain_.m_найтиИндекс(modeF, cd_Les_, _
                                    "", _
                                    cmbox_Порода.SelectedItem(0).ToString, _
                                    cmbox_УчЛесво.SelectedItem?(3).ToString,
-                                   txtbox_Урочище.Text.ToString, _
-                                   txtbox_Квартал.Text.ToString, _
-                                   txtbox_Выдел.Text.ToString)
+                                   txtbox_Урочище.Text, _
+                                   txtbox_Квартал.Text, _
+                                   txtbox_Выдел.Text)
         End If
     End Sub
 
@@ -274,15 +274,15 @@ Public Class frmAdd
             ElseIf modeF = "1" Then
                 ' A failed parse leaves poleValue at 0, so non-numeric text is rejected the same
                 ' way as an empty or zero area.
-                Decimal.TryParse(txtbox_Площадь.Text.ToString, poleValue)
-                If Convert.ToDouble(poleValue) = 0 Then
+                Decimal.TryParse(txtbox_Площадь.Text, poleValue)
+                If poleValue = 0 Then
                     MsgBox("Поле Площадь не может быть пустым или нулевым!", MsgBoxStyle.OkOnly)
                     Return False
                 End If
             ElseIf modeF = "2" Then
                 ' A value too large for Integer throws. The catch then returns False without
                 ' showing a message.
-                If txtbox_Количество.Text = "" Or CType(IIf(txtbox_Количество.Text.ToString = "", 0, txtbox_Количество.Text.ToString), Integer) = 0 Then
+                If txtbox_Количество.Text = "" Or CType(IIf(txtbox_Количество.Text = "", 0, txtbox_Количество.Text), Integer) = 0 Then
                     MsgBox("Поле Количество не может быть пустым или нулевым!", MsgBoxStyle.OkOnly)
                     Return False
                 End If
@@ -349,9 +349,9 @@ Public Class frmAdd
         Using conn As New System.Data.OleDb.OleDbConnection(String.Format(strConnBD, strBD))
             values_dictionary = New Dictionary(Of String, String)
             values_dictionary.Add("НаименованиеУчЛесничества", cmbox_УчЛесво.SelectedItem(3).ToString)
-            values_dictionary.Add("Урочище", txtbox_Урочище.Text.ToString)
-            values_dictionary.Add("Квартал", txtbox_Квартал.Text.ToString)
-            values_dictionary.Add("Выделы", txtbox_Выдел.Text.ToString)
+            values_dictionary.Add("Урочище", txtbox_Урочище.Text)
+            values_dictionary.Add("Квартал", txtbox_Квартал.Text)
+            values_dictionary.Add("Выделы", txtbox_Выдел.Text)
 
             If modeF = "1" Then
                 values_dictionary.Add("КодОбъектаЛС", cmbox_Объект.SelectedItem(0).ToString)
@@ -408,11 +408,11 @@ Public Class frmAdd
                     Dim values = New Dictionary(Of String, String)
 
                     If modeF = "1" Then
-                        values.Add("Площадь", txtbox_Площадь.Text.ToString)
+                        values.Add("Площадь", txtbox_Площадь.Text)
                     ElseIf modeF = "2" Then
                         values.Add("Аттестация", IIf(cmbox_Аттестация.SelectedItem.ToString = "да", "True", "False"))
                         values.Add("Семеношение", IIf(cmbox_Семеношение.SelectedItem.ToString = "да", "True", "False"))
-                        values.Add("Количество", txtbox_Количество.Text.ToString)
+                        values.Add("Количество", txtbox_Количество.Text)
                     Else
                     End If
                     ' The two yes/no fields are written into the SQL as literal True/False rather
@@ -479,14 +479,14 @@ Public Class frmAdd
                         If modeF = "1" Then
                             columnText &= ", Площадь"
                             valueText &= ", ?"
-                            insertValues.Add(txtbox_Площадь.Text.ToString)
+                            insertValues.Add(txtbox_Площадь.Text)
                         ElseIf modeF = "2" Then
                             columnText &= ", Аттестация" & ", Семеношение" & ", Количество"
                             ' The parameter order is subject, district, the four location fields,
                             ' the code, then Площадь or Количество. This matches the order of the
                             ' column list.
                             valueText &= ", " & IIf(cmbox_Аттестация.SelectedItem.ToString = "да", "True", "False") & ", " & IIf(cmbox_Семеношение.SelectedItem.ToString = "да", "True", "False") & ", ?"
-                            insertValues.Add(txtbox_Количество.Text.ToString)
+                            insertValues.Add(txtbox_Количество.Text)
                         Else
                         End If
 
@@ -511,17 +511,17 @@ Public Class frmAdd
                                            cmbox_Объект.SelectedItem(0).ToString, _
                                            "", _
                                            cmbox_УчЛесво.SelectedItem(3).ToString,
-                                           txtbox_Урочище.Text.ToString, _
-                                           txtbox_Квартал.Text.ToString, _
-                                           txtbox_Выдел.Text.ToString)
+                                           txtbox_Урочище.Text, _
+                                           txtbox_Квартал.Text, _
+                                           txtbox_Выдел.Text)
                 Else
                     Me.refMain_.m_найтиИндекс(modeF, cd_Les_, _
                                            "", _
                                            cmbox_Порода.SelectedItem(0).ToString, _
                                            cmbox_УчЛесво.SelectedItem(3).ToString,
-                                           txtbox_Урочище.Text.ToString, _
-                                           txtbox_Квартал.Text.ToString, _
-                                           txtbox_Выдел.Text.ToString)
+                                           txtbox_Урочище.Text, _
+                                           txtbox_Квартал.Text, _
+                                           txtbox_Выдел.Text)
                 End If
 
                 'закрытия окна и обновления данных
@@ -530,7 +530,7 @@ Public Class frmAdd
             Catch ex As Exception
                 ' Undoes every statement of this save together when any step throws.
                 tran.Rollback()
-                MsgBox("Ошибка при обновлении данных: " & vbCrLf & ex.Message.ToString, MsgBoxStyle.Exclamation, "Ошибка")
+                MsgBox("Ошибка при обновлении данных: " & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Ошибка")
                 Return False
             Finally
             End Try

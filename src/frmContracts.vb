@@ -22,7 +22,7 @@ Partial Public Class frmContracts
     Private components As System.ComponentModel.IContainer
 
 #Region "Variables"
-    Private modeForm_ As String
+    Private modeForm_ As Integer
     Private bsCountry As BindingSource
     Private bsGrid As BindingSource
     ''' <summary>
@@ -47,11 +47,10 @@ Partial Public Class frmContracts
     Private strQueryMain As String = ""
     Private indColStart As Integer = 0
     ''' <summary>
-    ''' The integer values are converted to strings when stored, for example "9" maps to "5".
-    ''' Readers must convert them back before using them as column indices. The keys are the same
-    ''' report numbers used in dict_Query, so a new report needs an entry in both.
+    ''' The index of the first data column of each report's grid, for example "9" maps to 5. The keys
+    ''' are the same report numbers used in dict_Query, so a new report needs an entry in both.
     ''' </summary>
-    Private dict_indCol As Dictionary(Of String, String) = New Dictionary(Of String, String) _
+    Private dict_indCol As Dictionary(Of String, Integer) = New Dictionary(Of String, Integer) _
         From {{"9", 5}, {"15", 12}, {"16", 10}, {"4", 4}, {"8", 11}, {"14", 6}}
     ''' <summary>
     ''' Starts empty. Entries are added per string key rather than preset here.

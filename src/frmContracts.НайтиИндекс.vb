@@ -10,13 +10,13 @@ Partial Public Class frmContracts
             ' Mode "1" matches on the object code and ignores cdWood; any other mode matches on
             ' the species code and ignores cdObj.
             If md = "1" Then
-                Dim r = From row In dtGrid.Rows.Cast(Of Object)() Where (CType(row, DataGridViewRow).Cells("КодЛесничества").Value.ToString = cdLes) And (CType(row, DataGridViewRow).Cells("КодОбъектаЛС").Value.ToString = cdObj) And (CType(row, DataGridViewRow).Cells("НаименованиеУчЛесничества").Value.ToString = sUchLes) And (CType(row, DataGridViewRow).Cells("Урочище").Value.ToString = sUr) And (CType(row, DataGridViewRow).Cells("Квартал").Value.ToString = sQu) And (CType(row, DataGridViewRow).Cells("Выделы").Value.ToString = sWd)
+                Dim r = From row In dtGrid.Rows.Cast(Of DataGridViewRow)() Where (row.Cells("КодЛесничества").Value.ToString = cdLes) And (row.Cells("КодОбъектаЛС").Value.ToString = cdObj) And (row.Cells("НаименованиеУчЛесничества").Value.ToString = sUchLes) And (row.Cells("Урочище").Value.ToString = sUr) And (row.Cells("Квартал").Value.ToString = sQu) And (row.Cells("Выделы").Value.ToString = sWd)
                 Select row.Index
                 If r.Count > 0 Then
                     ind = r(0)
                 End If
             Else
-                Dim r = From row In dtGrid.Rows.Cast(Of Object)() Where (CType(row, DataGridViewRow).Cells("КодЛесничества").Value.ToString = cdLes) And (CType(row, DataGridViewRow).Cells("КодПороды").Value.ToString = cdWood) And (CType(row, DataGridViewRow).Cells("НаименованиеУчЛесничества").Value.ToString = sUchLes) And (CType(row, DataGridViewRow).Cells("Урочище").Value.ToString = sUr) And (CType(row, DataGridViewRow).Cells("Квартал").Value.ToString = sQu) And (CType(row, DataGridViewRow).Cells("Выделы").Value.ToString = sWd)
+                Dim r = From row In dtGrid.Rows.Cast(Of DataGridViewRow)() Where (row.Cells("КодЛесничества").Value.ToString = cdLes) And (row.Cells("КодПороды").Value.ToString = cdWood) And (row.Cells("НаименованиеУчЛесничества").Value.ToString = sUchLes) And (row.Cells("Урочище").Value.ToString = sUr) And (row.Cells("Квартал").Value.ToString = sQu) And (row.Cells("Выделы").Value.ToString = sWd)
                 Select row.Index
                 If r.Count > 0 Then
                     ind = r(0)

@@ -50,8 +50,8 @@ Partial Public Class frmContracts
                     ' Only columns from indColStart onward are compared; the columns before it are
                     ' keys and captions.
                     For j = indColStart To dtGrid.Columns.Count - 1
-                        nameCol = dtGrid.Columns(j).Name.ToString
-                        captionCol = dtGrid.Columns(j).HeaderText.ToString
+                        nameCol = dtGrid.Columns(j).Name
+                        captionCol = dtGrid.Columns(j).HeaderText
                         valColCurStr = dtGrid.Rows(i).Cells(nameCol).Value
                         If mdlПараметры.номерГЛР_безООПТ = "15" Then
 
@@ -66,7 +66,7 @@ Partial Public Class frmContracts
                                 If d.Key = "Меньше" And valColCurStr > rowsDoc(nameCol).ToString Then
                                     ' The timestamp and the tab name are written only once, before
                                     ' the first mismatch of the run.
-                                    If Not isDirty = True Then
+                                    If Not isDirty Then
                                         mdlOption.WriterTXT(mdlПараметры.fileErrors, Now.ToString("yyyy.MM.dd HH:mm:ss"), True)
                                         ' If the combo name is missing from the dictionary,
                                         ' TryGetValue sets the index to 0, so the first tab name
@@ -283,7 +283,7 @@ Partial Public Class frmContracts
                     ' Columns 0 to 10 are left as they are; every column from index 11 on is
                     ' overwritten.
                     For i = 11 To mdlПараметры.ds.Tables("Данные").Columns.Count - 1
-                        nameCol = mdlПараметры.ds.Tables("Данные").Columns(i).ColumnName.ToString
+                        nameCol = mdlПараметры.ds.Tables("Данные").Columns(i).ColumnName
                         accSum = Nothing
                         ' Only two-character КодСтроки that are multiples of 10 are summed, except
                         ' 30; so 10 and 20 count, while 15, 30 and 100 do not. A non-numeric code
@@ -292,7 +292,7 @@ Partial Public Class frmContracts
                                         (row("КодСубъектаРФ").ToString = cd_Sub AndAlso
                                         row("КодЛесничества").ToString = cd_Les AndAlso
                                         Mid(row("КодВидаРубок").ToString, 2) = Mid(cd_Vrubki, 2) AndAlso
-                                        row("КодСтроки").ToString Mod 10 = 0 AndAlso row("КодСтроки").ToString <> "30" AndAlso CStr(row("КодСтроки").ToString).Length = 2
+                                        row("КодСтроки").ToString Mod 10 = 0 AndAlso row("КодСтроки").ToString <> "30" AndAlso row("КодСтроки").ToString.Length = 2
                                         )
                                         Select CDec(row(nameCol).ToString)).Sum
                         rowC(i) = accSum

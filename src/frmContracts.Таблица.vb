@@ -30,7 +30,7 @@ Partial Public Class frmContracts
                 ' form and shows frmMain again. m_ДаннВТаблицу runs here, before the filters are
                 ' set.
                 If Not CallByName(Me, elem.Key, CallType.Method) Then
-                    Throw New MyException(elem.Value.ToString)
+                    Throw New MyException(elem.Value)
                 End If
             Next
 
@@ -136,8 +136,7 @@ Partial Public Class frmContracts
 
         Try
 
-            ' dict_indCol stores the value as text, and it is converted to Integer when the call
-            ' returns. A missing key gives 0, so formatting then starts at the first column.
+            ' A missing key gives 0, so formatting then starts at the first column.
             dict_indCol.TryGetValue(номерГЛР_безООПТ, indColStart)
 
             If Not номерГЛР.Contains("14") Then

@@ -55,10 +55,10 @@ Partial Class frmContracts
 
     Public Property modeForm As Integer
         Get
-            Return CInt(modeForm_)
+            Return modeForm_
         End Get
         Set(value As Integer)
-            modeForm_ = CStr(value)
+            modeForm_ = value
         End Set
     End Property
 End Class

@@ -124,7 +124,7 @@ Public Class frmMain
     Private Sub btn_Пересылка_Click(sender As Object, e As EventArgs) Handles btn_Пересылка.Click
         ' Sums are recalculated first so the transfer file carries current totals.
         m_ПересчитатьСуммы()
-        СоздатьПересФайл(cmbox_СубъектРФ.Text.ToString, cmbox_Лесничество.Text.ToString, cmbox_ПериодОтчета.Text.ToString)
+        СоздатьПересФайл(cmbox_СубъектРФ.Text, cmbox_Лесничество.Text, cmbox_ПериодОтчета.Text)
     End Sub
 #End Region
 

@@ -111,7 +111,7 @@ Module mdlOption
                 ' ds.
                 query.CommandText = "DELETE FROM Данные_" & номерГЛР_безООПТ & "ГЛР" & ";"
                 query.ExecuteNonQuery()
-                Dim rows() As DataRow = (CType(ds.Tables("Данные"), DataTable)).Select(where)
+                Dim rows() As DataRow = ds.Tables("Данные").Select(where)
                 If rows.Count > 0 Then
                     dtMerge = rows.CopyToDataTable()
                     dtMerge.TableName = "Данные_"
@@ -137,7 +137,7 @@ Module mdlOption
                             strParams += ",?"
                             ' Empty values in columns whose name contains "Дата" are sent as
                             ' DBNull. Every other value is sent as text and converted by Jet.
-                            query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtMerge.Columns(i).ColumnName.ToString.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
+                            query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtMerge.Columns(i).ColumnName.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
                         Next
                         query.CommandText = String.Format("INSERT INTO Данные_{0}ГЛР ({1}) VALUES ({2})", номерГЛР_безООПТ, strColumns, strParams.Substring(1))
                         query.ExecuteNonQuery()
@@ -151,7 +151,7 @@ Module mdlOption
                 ' Rollback also undoes the DELETE, so the table keeps its previous rows on
                 ' failure.
                 tran.Rollback()
-                MsgBox("Ошибка при обновлении данных: " & vbNewLine & ex.Message.ToString, MsgBoxStyle.Exclamation, "Ошибка")
+                MsgBox("Ошибка при обновлении данных: " & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "Ошибка")
                 Return False
             End Try
         End Using
@@ -317,7 +317,7 @@ Module mdlOption
             ' Double quotes are removed from the forestry name. The "(Все)" selection adds no
             ' forestry part.
             Dim nameFile As String = "БД_" & номерГЛР & "_RALROLIA_" & accVersionCur & "_" & nameSub & IIf(nameLes <> "(Все)", "_" + nameLes.Replace("""", ""), "") _
-                                      & "_" & My.Forms.frmMain.cmbox_ПериодОтчета.Text.ToString
+                                      & "_" & My.Forms.frmMain.cmbox_ПериодОтчета.Text
 
             Dim strPath As String = Application.StartupPath & "\АрхивыДляПересылки\"
 
@@ -568,7 +568,7 @@ Module mdlOption
                 Do While (reader.Read())
                     ' The file's КодБазы must equal the local КодБД. The local КодБД must also
                     ' equal the code configured for номерГЛР in dict_CodesBD.
-                    If Not КодБД = CType(reader(1).ToString, String) Then
+                    If Not КодБД = reader(1).ToString Then
                         Return "Загружаемый файл не является файлом АРМ " + номерГЛР + " RALROLIA."
                     Else
                         Dim codeBD As String = ""
@@ -579,11 +579,11 @@ Module mdlOption
 
                     End If
 
-                    version_Imp = CType(reader(0).ToString, String)
-                    If Not codeSub = CType(reader(2).ToString, String) Then
+                    version_Imp = reader(0).ToString
+                    If Not codeSub = reader(2).ToString Then
                         Return "Загружаемый файл пренадлежит другому субъекту."
                     End If
-                    cdLes = CType(reader(3).ToString, String)
+                    cdLes = reader(3).ToString
                 Loop
                 reader.Close()
 
@@ -909,7 +909,7 @@ Module mdlOption
 #End Region
 #Region "Названия COLUMN для dvgrid --nameColumns() As String()"
     Public Function nameColumns() As String()
-        If номерГЛР_безООПТ = 9 Then
+        If номерГЛР_безООПТ = "9" Then
             Return New String() {"КС", "КЛ", "Лесничество", "id", "Право пользования", "Заготовка древесины, тыс. куб. м", _
                                       "Заготовка древесины при остальных видах, тыс. куб. м", "Заготовка живицы, тыс. куб. м", "Заготовка и сбор недревесных лесн. ресурсов, га", _
                                       "Заготовка пищевых лесн. ресурсов и сбор лек. средств, га", "Осуществление видов дея-ти в сфере охотнич. хоз-ва, га", _
@@ -1218,7 +1218,7 @@ Module mdlOption
                         ' values.
                         query.ExecuteNonQuery()
                     Catch ex As Exception
-                        MsgBox("Ошибка при создании копий БД: " & vbNewLine & ex.Message.ToString, MsgBoxStyle.Exclamation, "Ошибка")
+                        MsgBox("Ошибка при создании копий БД: " & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "Ошибка")
                     Finally
                     End Try
                 End Using
@@ -1233,9 +1233,9 @@ Module mdlOption
 #End Region
 #Region "m_ОбновитьСловари() Обновление Словаря по саттусу  Справочники"
     Public Sub m_ОбновитьСловари()
-        ' Integer keys are stored as strings and converted back by GetColumns. Each Excel sheet
-        ' must be named after its table, with the columns listed there.
-        Dim dictDic As New Dictionary(Of String, String) From {{1, "Словарь_УчастковыхЛесничеств"},
+        ' The keys are the GetColumns numbers. Each Excel sheet must be named after its table, with
+        ' the columns listed there.
+        Dim dictDic As New Dictionary(Of Integer, String) From {{1, "Словарь_УчастковыхЛесничеств"},
                                                              {3, "Словарь_СубъектовРФ"},
                                                              {2, "Словарь_Лесничеств"}}
         Dim strParams As String = ""
@@ -1274,7 +1274,7 @@ Module mdlOption
                             Dim dtSource As DataTable
                             Dim adapSource As OleDbDataAdapter
                             Dim queryExcel As OleDbCommand
-                            For Each dicAcc As KeyValuePair(Of String, String) In dictDic
+                            For Each dicAcc As KeyValuePair(Of Integer, String) In dictDic
                                 fromDic = "[" & dicAcc.Value & "$]"
                                 toDic = dicAcc.Value
                                 strColumns = GetColumns(dicAcc.Key)
@@ -1292,7 +1292,7 @@ Module mdlOption
                                         strParams += ",?"
                                         ' Values are written as text. Only empty values in "Дата"
                                         ' columns become DBNull.
-                                        query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtSource.Columns(i).ColumnName.ToString.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
+                                        query.Parameters.AddWithValue("@p" & i.ToString, IIf(dtSource.Columns(i).ColumnName.Contains("Дата") And dr(i).ToString = "", DBNull.Value, dr(i).ToString))
                                     Next
                                     query.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", toDic, strColumns, strParams.Substring(1))
                                     query.ExecuteNonQuery()
@@ -1383,7 +1383,7 @@ Module mdlOption
                 If dtRow.Cells.Count <> 15 Then Return False
                 ' The main table is matched on forestry, object, uch. forestry, urochishche,
                 ' quarter and vydels. The _Плюс table uses КодПороды in place of the object code.
-                listIndex = CType(IIf(modeDel = "1", listRow1, listRow14), List(Of Integer))
+                listIndex = If(modeDel = "1", listRow1, listRow14)
                 For Each inRow As Integer In listIndex
                     strWhere += String.Format(" AND {0} = ?", listParam(inRow))
                 Next
