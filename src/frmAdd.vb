@@ -89,14 +89,14 @@ Public Class frmAdd
     End Sub
 
     Private Sub txtbox_Площадь_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles txtbox_Площадь.KeyPress, txtbox_Количество.KeyPress
-        ' Allows comma (44), Enter (13), Backspace (8) and digits. This handler is also attached
-        ' to txtbox_Количество. Its second handler never clears Handled, so a comma is still
-        ' blocked there.
-        If Not (Asc(e.KeyChar) = 44 Or Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 8 Or IsNumeric(e.KeyChar.ToString)) Then e.Handled = True
+        ' Allows comma, Enter, Backspace and digits. This handler is also attached to
+        ' txtbox_Количество. Its second handler never clears Handled, so a comma is still blocked
+        ' there.
+        If Not (e.KeyChar = ","c Or e.KeyChar = ControlChars.Cr Or e.KeyChar = ControlChars.Back Or IsNumeric(e.KeyChar.ToString)) Then e.Handled = True
     End Sub
 
     Private Sub txtbox_Количество_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles txtbox_Количество.KeyPress
-        If Not (Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 8 Or IsNumeric(e.KeyChar.ToString)) Then e.Handled = True
+        If Not (e.KeyChar = ControlChars.Cr Or e.KeyChar = ControlChars.Back Or IsNumeric(e.KeyChar.ToString)) Then e.Handled = True
     End Sub
 
     Private Sub txtbox_Площадь_Validated(sender As Object, e As System.EventArgs) Handles txtbox_Площадь.Validated

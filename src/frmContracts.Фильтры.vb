@@ -41,11 +41,11 @@ Partial Public Class frmContracts
                         End If
                     Next
                 Else
-                    MsgBox("Ошибка при наименовании столбцов в таблице: не совпадает количество столбцов в таблице!", 48, "Ошибка")
+                    MsgBox("Ошибка при наименовании столбцов в таблице: не совпадает количество столбцов в таблице!", MsgBoxStyle.Exclamation, "Ошибка")
                 End If
             End With
         Catch ex As Exception
-            MsgBox("Ошибка при наименовании столбцов в таблице: " & vbCrLf & ex.Message, 48, "Ошибка")
+            MsgBox("Ошибка при наименовании столбцов в таблице: " & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Ошибка")
         End Try
     End Sub
 
@@ -96,7 +96,7 @@ Partial Public Class frmContracts
                 End If
             End If
         Catch ex As Exception
-            MsgBox(ex.Message, 48, "Error")
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally
             ' The cursor is restored on every path, including a cancelled close and a caught
             ' exception.
@@ -110,7 +110,7 @@ Partial Public Class frmContracts
     Private Sub DataGridView_DataError(sender As Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dtGrid.DataError
         If (e.Context And (DataGridViewDataErrorContexts.Parsing Or DataGridViewDataErrorContexts.Commit _
                                  Or DataGridViewDataErrorContexts.CurrentCellChange)) <> 0 Then
-            MsgBox("Введенное значение не соответствует типу поля!" & vbNewLine & vbNewLine & "Введите правильное значение.", 48, "Ошибка ввода")
+            MsgBox("Введенное значение не соответствует типу поля!" & vbNewLine & vbNewLine & "Введите правильное значение.", MsgBoxStyle.Exclamation, "Ошибка ввода")
             ' The grid column index is applied directly to the Данные table, which is correct
             ' only while the grid's columns line up with the table's; the row is the one behind
             ' the grid row, whatever the filter. A DateTime cell is cleared to DBNull, integer and
@@ -144,10 +144,10 @@ Partial Public Class frmContracts
         Try
             Exit Sub
         Catch ex As Exception
-            MsgBox("Ошибка в данных: " & vbCrLf & ex.Message, 48, "Ошибка при проверке данных")
+            MsgBox("Ошибка в данных: " & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Ошибка при проверке данных")
         Finally
             If strError.Length > 0 Then
-                MsgBox(strError & vbNewLine & "Исправьте данные или отмените изменения, нажав Esc", 48, "Ошибка ввода")
+                MsgBox(strError & vbNewLine & "Исправьте данные или отмените изменения, нажав Esc", MsgBoxStyle.Exclamation, "Ошибка ввода")
                 e.Cancel = True
             End If
         End Try
@@ -226,7 +226,7 @@ Partial Public Class frmContracts
             ' An empty filter string shows every row.
             bsGrid.Filter = filterText
         Catch ex As Exception
-            MsgBox("Ошибка при настройке фильтров: " & vbCrLf & ex.Message, 48, "Ошибка")
+            MsgBox("Ошибка при настройке фильтров: " & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Ошибка")
         End Try
 
     End Sub
