@@ -1,5 +1,4 @@
 Imports System.IO
-Imports JRO
 
 Module L_program
 

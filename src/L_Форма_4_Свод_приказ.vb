@@ -1,5 +1,4 @@
 Imports System.Data.OleDb
-Imports Microsoft.VisualBasic.FileIO
 Imports System.IO
 
 Partial Module L_Отчёты

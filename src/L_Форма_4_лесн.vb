@@ -1,6 +1,5 @@
 Imports System.Data.OleDb
 Imports System.IO
-Imports System.IO.Directory
 Imports VB = Microsoft.VisualBasic
 
 Partial Module L_Отчёты

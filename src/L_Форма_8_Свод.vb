@@ -1,10 +1,8 @@
 Imports System.IO
 Imports Microsoft.VisualBasic
-Imports Microsoft.VisualBasic.ApplicationServices
 Imports System
 Imports System.Data
 Imports System.Data.OleDb
-Imports System.Text.RegularExpressions
 
 Partial Module L_Отчёты
 

@@ -1,5 +1,4 @@
 Imports System.Data
-Imports System.Data.SqlClient
 Imports System.Data.OleDb
 ''' <summary>
 ''' Add/edit form for one seed-production object or outstanding tree in the forest district given by

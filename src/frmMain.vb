@@ -1,7 +1,6 @@
 Imports System.Windows.Forms
 
 Public Class frmMain
-    Private codeSub, codeLesn As String
 
     Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
