@@ -30,8 +30,8 @@ Partial Module L_Отчёты
             '-----------
 
             Dim nameMySub, nameMyLesn As String
-            Dim ssl As String
-            ssl = ""
+            Dim strSQL As String
+            strSQL = ""
             cmd = New OleDbCommand
             cmd_int = New OleDbCommand
             Dim myQ As Integer = 0
@@ -66,9 +66,9 @@ Partial Module L_Отчёты
 
             '-------
             If myLesn = "*" Then ' формируем пакет
-                ssl = "SELECT Словарь_СубъектовРФ.НаименованиеСубъектаРФ FROM Словарь_СубъектовРФ " _
+                strSQL = "SELECT Словарь_СубъектовРФ.НаименованиеСубъектаРФ FROM Словарь_СубъектовРФ " _
                             + " WHERE ((Словарь_СубъектовРФ.КодСубъектаРФ)='" + mySubSql + "');"
-                cmd = New OleDbCommand(ssl, con)
+                cmd = New OleDbCommand(strSQL, con)
                 rdr = cmd.ExecuteReader
                 ' Only the first match is used; with no match the region name stays "".
                 Do While rdr.Read
@@ -79,14 +79,14 @@ Partial Module L_Отчёты
 
                 L_Выполнение_ПБ.Show()
                 'ищем ЛЕСНИЧЕСТВА'
-                ssl = "SELECT distinct Данные_4ГЛР.КодЛесничества, Словарь_Лесничеств.НаименованиеЛесничества " _
+                strSQL = "SELECT distinct Данные_4ГЛР.КодЛесничества, Словарь_Лесничеств.НаименованиеЛесничества " _
                     + " FROM Данные_4ГЛР INNER JOIN Словарь_Лесничеств ON (Данные_4ГЛР.КодЛесничества = Словарь_Лесничеств.КодЛесничества)" +
                 " AND (Данные_4ГЛР.КодСубъектаРФ = Словарь_Лесничеств.КодСубъектаРФ) " _
                     + " WHERE (((Данные_4ГЛР.КодСубъектаРФ)='" +
                     mySubSql +
                     "'));"
                 i_str_кол_во_лесничеств = 0
-                cmd = New OleDbCommand(ssl, con)
+                cmd = New OleDbCommand(strSQL, con)
                 rdr = cmd.ExecuteReader
 
                 Do While rdr.Read
@@ -95,7 +95,7 @@ Partial Module L_Отчёты
                 rdr.Close()
 
                 ' выбираем лесничества
-                cmd = New OleDbCommand(ssl, con)
+                cmd = New OleDbCommand(strSQL, con)
                 rdr = cmd.ExecuteReader
                 ' Each district row gets its own copy of the template, so rows inserted for one
                 ' district never carry into the next file.
@@ -113,7 +113,7 @@ Partial Module L_Отчёты
                     myWS.cells(8, 5).value = frmMain.cmbox_ПериодОтчета.Text
                     '------------
                     ' читаем значения 
-                    ssl = "SELECT Данные_4ГЛР.НаименованиеУчЛесничества, Данные_4ГЛР.РеквизитМатНомер, " +
+                    strSQL = "SELECT Данные_4ГЛР.НаименованиеУчЛесничества, Данные_4ГЛР.РеквизитМатНомер, " +
                         "Данные_4ГЛР.РеквизитМатДата, Данные_4ГЛР.РеквизитКоНомер, Данные_4ГЛР.РеквизитКоДата, " +
                         "Данные_4ГЛР.Площадь, Данные_4ГЛР.КолКвартал, Данные_4ГЛР.КолВыдел, Данные_4ГЛР.ПлощадьКроме  " _
                                 + "FROM Данные_4ГЛР  WHERE (((Данные_4ГЛР.КодСубъектаРФ)='" + mySubSql +
@@ -122,7 +122,7 @@ Partial Module L_Отчёты
                     ' This counts every sub-unit row of the district, the ИТОГО row included, so
                     ' that the template can be widened before filling.
                     myQ = 0
-                    cmd_int = New OleDbCommand(ssl, con)
+                    cmd_int = New OleDbCommand(strSQL, con)
                     rdr1 = cmd_int.ExecuteReader
                     Do While rdr1.Read
                         myQ = myQ + 1
@@ -138,13 +138,13 @@ Partial Module L_Отчёты
                     ' The total row is stored with the name ' ИТОГО' and a leading space, so the
                     ' match must keep that space. The name column is blanked here and set just
                     ' below.
-                    ssl = "SELECT '' as НаименованиеУчЛесничества, Данные_4ГЛР.РеквизитМатНомер, " +
+                    strSQL = "SELECT '' as НаименованиеУчЛесничества, Данные_4ГЛР.РеквизитМатНомер, " +
                         "Данные_4ГЛР.РеквизитМатДата, Данные_4ГЛР.РеквизитКоНомер, Данные_4ГЛР.РеквизитКоДата, " +
                         "Данные_4ГЛР.Площадь, Данные_4ГЛР.КолКвартал, Данные_4ГЛР.КолВыдел, Данные_4ГЛР.ПлощадьКроме  " _
                                 + "FROM Данные_4ГЛР  WHERE (((Данные_4ГЛР.КодСубъектаРФ)='" + mySubSql +
                                 "') AND ((Данные_4ГЛР.КодЛесничества)='" + lesnCodeSql +
                                 "') and (Данные_4ГЛР.НаименованиеУчЛесничества=' ИТОГО'));"
-                    CFRXLOut(myWS, ssl, 18, 1)  '---получили строку  Итого ---
+                    CFRXLOut(myWS, strSQL, 18, 1)  '---получили строку  Итого ---
                     ' The blank name cell of the total row is then overwritten with the district
                     ' name and set bold.
                     myWS.cells(18, 1).value = rdr(1)
@@ -153,7 +153,7 @@ Partial Module L_Отчёты
                     ' In sub-unit rows, the document number and date columns and the excluded-area
                     ' column are printed as 'x'. Only area, quarter count and plot count come from
                     ' the data. The sort order matches the count above.
-                    ssl = "SELECT Данные_4ГЛР.НаименованиеУчЛесничества, " +
+                    strSQL = "SELECT Данные_4ГЛР.НаименованиеУчЛесничества, " +
                         "'x' as РеквизитМатНомер, " +
                         "'x' as РеквизитМатДата, " +
                         "'x' as РеквизитКоНомер, " +
@@ -164,7 +164,7 @@ Partial Module L_Отчёты
                         "') AND ((Данные_4ГЛР.КодЛесничества)='" + lesnCodeSql +
                         "') and (Данные_4ГЛР.НаименованиеУчЛесничества<>' ИТОГО')) ORDER BY Данные_4ГЛР.НаименованиеУчЛесничества;"
                     ' Detail rows start at row 19, directly under the total.
-                    CFRXLOut(myWS, ssl, 19, 1)
+                    CFRXLOut(myWS, strSQL, 19, 1)
 
                     '----------------------
 
@@ -200,11 +200,11 @@ Partial Module L_Отчёты
                 '--------------------------
 
                 '  Лесничество
-                ssl = "SELECT Словарь_СубъектовРФ.НаименованиеСубъектаРФ, Словарь_Лесничеств.НаименованиеЛесничества " _
+                strSQL = "SELECT Словарь_СубъектовРФ.НаименованиеСубъектаРФ, Словарь_Лесничеств.НаименованиеЛесничества " _
                     + " FROM Словарь_СубъектовРФ INNER JOIN Словарь_Лесничеств ON Словарь_СубъектовРФ.КодСубъектаРФ = Словарь_Лесничеств.КодСубъектаРФ " _
                     + " WHERE (((Словарь_СубъектовРФ.КодСубъектаРФ)='" + mySubSql + "') AND ((Словарь_Лесничеств.КодЛесничества)='" +
                     myLesnSql + "'));"
-                cmd = New OleDbCommand(ssl, con)
+                cmd = New OleDbCommand(strSQL, con)
                 rdr = cmd.ExecuteReader
                 ' Only the first row is used; an unknown code pair leaves both names as "" in the
                 ' header.
@@ -221,21 +221,21 @@ Partial Module L_Отчёты
                 myWS.cells(8, 5).value = frmMain.cmbox_ПериодОтчета.Text
 
                 L_Выполнение_ПБ.LabelFile.Text = "Заполняется отчёт по приказу по лесничеству " + vbNewLine + nameMyLesn
-                ssl = "SELECT ПериодОтчета.ДатаОтчета FROM ПериодОтчета;"
-                cmd = New OleDbCommand(ssl, con)
+                strSQL = "SELECT ПериодОтчета.ДатаОтчета FROM ПериодОтчета;"
+                cmd = New OleDbCommand(strSQL, con)
                 rdr = cmd.ExecuteReader
                 rdr.Close()
                 myWS = myApp.ActiveWorkbook.Sheets("4-RALROLIA_лесничество")
                 myWS.select()
                 '--------------------------
                 ' читаем значения по конкретному субъекту и лесничеству и конкретной строке (в ней указано наименование лесничества и учитывается от субъект и лесничество
-                ssl = "SELECT Данные_4ГЛР.НаименованиеУчЛесничества, Данные_4ГЛР.РеквизитМатНомер, " +
+                strSQL = "SELECT Данные_4ГЛР.НаименованиеУчЛесничества, Данные_4ГЛР.РеквизитМатНомер, " +
                       "Данные_4ГЛР.РеквизитМатДата, Данные_4ГЛР.РеквизитКоНомер, Данные_4ГЛР.РеквизитКоДата, " +
                       "Данные_4ГЛР.Площадь, Данные_4ГЛР.КолКвартал, Данные_4ГЛР.КолВыдел, Данные_4ГЛР.ПлощадьКроме  " _
                       + "FROM Данные_4ГЛР  WHERE (((Данные_4ГЛР.КодСубъектаРФ)='" + mySubSql +
                       "') AND ((Данные_4ГЛР.КодЛесничества)='" + myLesnSql + "')) ORDER BY Данные_4ГЛР.НаименованиеУчЛесничества;"
                 myQ = 0
-                cmd_int = New OleDbCommand(ssl, con)
+                cmd_int = New OleDbCommand(strSQL, con)
                 rdr1 = cmd_int.ExecuteReader
                 Do While rdr1.Read
                     myQ = myQ + 1
@@ -248,18 +248,18 @@ Partial Module L_Отчёты
                         myWS.cells(19, 1).EntireRow.Insert(CopyOrigin:=1)
                     Next
                 End If
-                ssl = "SELECT '' as НаименованиеУчЛесничества, Данные_4ГЛР.РеквизитМатНомер, " +
+                strSQL = "SELECT '' as НаименованиеУчЛесничества, Данные_4ГЛР.РеквизитМатНомер, " +
                       "Данные_4ГЛР.РеквизитМатДата, Данные_4ГЛР.РеквизитКоНомер, Данные_4ГЛР.РеквизитКоДата, " +
                       "Данные_4ГЛР.Площадь, Данные_4ГЛР.КолКвартал, Данные_4ГЛР.КолВыдел, Данные_4ГЛР.ПлощадьКроме  " _
                       + "FROM Данные_4ГЛР  WHERE (((Данные_4ГЛР.КодСубъектаРФ)='" + mySubSql +
                       "') AND ((Данные_4ГЛР.КодЛесничества)='" + myLesnSql + "') and (Данные_4ГЛР.НаименованиеУчЛесничества=' ИТОГО'));"
-                CFRXLOut(myWS, ssl, 18, 1)  '---получили строку  Итого ---
+                CFRXLOut(myWS, strSQL, 18, 1)  '---получили строку  Итого ---
                 ' The total row shows the district name from the dictionary and is set bold, as in
                 ' batch mode.
                 myWS.cells(18, 1).value = nameMyLesn
                 myWS.cells(18, 1).Font.Bold = True
 
-                ssl = "SELECT Данные_4ГЛР.НаименованиеУчЛесничества, " +
+                strSQL = "SELECT Данные_4ГЛР.НаименованиеУчЛесничества, " +
                                         "'x' as РеквизитМатНомер, " +
                                         "'x' as РеквизитМатДата, " +
                                         "'x' as РеквизитКоНомер, " +
@@ -269,7 +269,7 @@ Partial Module L_Отчёты
                                         + "FROM Данные_4ГЛР  WHERE (((Данные_4ГЛР.КодСубъектаРФ)='" + mySubSql +
                                         "') AND ((Данные_4ГЛР.КодЛесничества)='" + myLesnSql +
                                         "') and (Данные_4ГЛР.НаименованиеУчЛесничества<>' ИТОГО')) ORDER BY Данные_4ГЛР.НаименованиеУчЛесничества;"
-                CFRXLOut(myWS, ssl, 19, 1)
+                CFRXLOut(myWS, strSQL, 19, 1)
 
                 '----------------------
 

@@ -18,7 +18,7 @@ Partial Module L_Отчёты
             Dim mySubName, myLesnName, myPath, myShablon As String
             Dim mySQLStr As String = ""
             Dim oExcel As Object
-            Dim intСстр As Integer
+            Dim countLesn As Integer
 
             rr = 1
             mySubName = "" : myLesnName = ""
@@ -63,12 +63,12 @@ Partial Module L_Отчёты
                                 " WHERE (((Данные_9ГЛР.КодСубъектаРФ)=?));"
                     'множество лесничеств в субъекте
                     'выясняем количество лесничеств у выбранного субъекта
-                    intСстр = 0
+                    countLesn = 0
                     myCmd = New OleDb.OleDbCommand(mySQLStr, cnBD)
                     myCmd.Parameters.AddWithValue("?", mySub)
                     rdr = myCmd.ExecuteReader
                     Do While rdr.Read
-                        intСстр = intСстр + 1
+                        countLesn = countLesn + 1
                     Loop
                     rdr.Close()
                     ' The query runs a second time because the counting loop used up the first

@@ -23,7 +23,6 @@ Partial Public Class frmContracts
 
 #Region "Variables"
     Private modeForm_ As Integer
-    Private bsCountry As BindingSource
     Private bsGrid As BindingSource
     ''' <summary>
     ''' Each key is a report table number and selects the query for the matching Данные_&lt;n&gt;ГЛР

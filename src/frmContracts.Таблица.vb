@@ -286,7 +286,7 @@ Partial Public Class frmContracts
 
         Try
 
-            Dim listControl_Quarter As New List(Of String) From {"РеквизитМатНомер", "РеквизитМатДата", "РеквизитКоНомер", "РеквизитКоДата", "ПлощадьКроме"}
+            Dim listControl_Requisites As New List(Of String) From {"РеквизитМатНомер", "РеквизитМатДата", "РеквизитКоНомер", "РеквизитКоДата", "ПлощадьКроме"}
             Dim listControl_Total As New List(Of String) From {"Площадь", "КолКвартал", "КолВыдел"}
             Dim listControl_Seedling As New List(Of String) From {"НаимПороды", "Аттестация", "Семеношение", "Количество"}
             Dim listControl_Объекты As New List(Of String) From {"Площадь", "Наименование"}
@@ -319,7 +319,7 @@ Partial Public Class frmContracts
                         If .Rows.Item(rowInd).Cells("НаименованиеУчЛесничества").Value.ToString = " ИТОГО" Then         'СМОТРИМ ИТОГОВУЮ СТРОКУ
                             lockedColumns = listControl_Total
                         Else
-                            lockedColumns = listControl_Quarter
+                            lockedColumns = listControl_Requisites
                         End If
 
                         For Each col In lockedColumns

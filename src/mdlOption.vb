@@ -1015,10 +1015,9 @@ Module mdlOption
         ' ReadBytes reads on until it has the count or the stream ends; one Read of a GZipStream
         ' may return less.
         Dim bytes As Byte() = New BinaryReader(zipStream).ReadBytes(Marshal.SizeOf(GetType(Int32)))
-        Dim Readed As Integer = bytes.Length
 
         ' Fewer than 4 bytes means the end of the archive. False ends the caller's read loop.
-        If Readed < Marshal.SizeOf(GetType(Int32)) Then
+        If bytes.Length < Marshal.SizeOf(GetType(Int32)) Then
             Return False
         End If
 
